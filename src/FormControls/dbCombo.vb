@@ -1,0 +1,11 @@
+Namespace FormControls
+Public Class dbCombo : Inherits System.Windows.Forms.ComboBox
+
+    Public Sub New()
+        MyBase.New
+        ' Set after MyBase.New so ivory replaces the ComboBox default background.
+        Me.BackColor = System.Drawing.Color.Ivory
+    End Sub
+
+End Class
+End Namespace
