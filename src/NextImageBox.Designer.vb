@@ -54,7 +54,7 @@ Partial Class NextImageBox
         '
         'gbxImage
         '
-        Me.gbxImage.Controls.Add(Me.ImageBox1)
+        Me.gbxImage.Controls.Add(Me.ImageBox)
         Me.gbxImage.Controls.Add(Me.lblFileName)
         Me.gbxImage.Dock = System.Windows.Forms.DockStyle.Fill
         Me.gbxImage.Location = New System.Drawing.Point(0, 25)

@@ -299,7 +299,7 @@ Public Class XComboColumn : Inherits DataGridViewComboBoxColumn
         DalX = PDal
         MyOwiningGrid = Me.DataGridView
         DT.Clear()
-        DT = PDal.GetDataTable(Query, Nothing)
+        DT = PDal.GetDataTable(Query)
         Me.Items.Clear()
         For Each R In DT.Rows
             Me.Items.Add(R.Item(1))
@@ -444,7 +444,7 @@ Public Class XComboColumn : Inherits DataGridViewComboBoxColumn
         ' Reloads the list from the same query and DAL. This handler is only attached by
         ' FillCombo, so both are always set here.
         DT.Clear()
-        DT = DalX.GetDataTable(Qry, Nothing)
+        DT = DalX.GetDataTable(Qry)
         Me.Items.Clear()
         For Each R In DT.Rows
             Items.Add(R.Item(1))

@@ -382,7 +382,7 @@ Public Class DAL
     End Function
     Private Sub ShowError(ByVal Ex As SqlException)
         If ShowMessage(Ex.Number, Fields.NOTHING, FormatField(GetField(Ex))) = False Then
-            MessageBox.Show(Ex.Message, "System Error", MessageBoxButtons.OK, MessageBoxIcon.None, MessageBoxDefaultButton.Button1)
+            Windows.Forms.MessageBox.Show(Ex.Message, "System Error", MessageBoxButtons.OK, MessageBoxIcon.None, MessageBoxDefaultButton.Button1)
         End If
     End Sub
 
@@ -398,7 +398,7 @@ Public Class DAL
                 Msg = Msg.Replace("%p%", Prefix).Trim
             End If
             Msg = Msg.Replace("%s%", Suffix).Trim
-            MessageBox.Show(Msg, xCaption, xButton, xIcon, xDefaultButton)
+            Windows.Forms.MessageBox.Show(Msg, xCaption, xButton, xIcon, xDefaultButton)
             Return True
         End If
         Return False

@@ -54,7 +54,7 @@ Namespace DatabaseObjects
         XRecordIndex -= 1
         Return True
     End Function
-    Default Public Property [Fields](ByVal Key As String) As Object
+    Default Public Property Item(ByVal Key As String) As Object
         Get
             Return Dt.Rows.Item(XRecordIndex).Item(Key)
         End Get
@@ -63,7 +63,7 @@ Namespace DatabaseObjects
         End Set
     End Property
 
-    Default Public Property [Fields](ByVal ColIndex As Integer) As Object
+    Default Public Property Item(ByVal ColIndex As Integer) As Object
         Get
             Return Dt.Rows.Item(XRecordIndex).Item(ColIndex)
         End Get

@@ -21,7 +21,7 @@ Public Class XCombo
     ''' </summary>
     Public Sub FillCombo(Query As String, PDal As DatabaseObjects.DAL)
         XTable.Clear()
-        XTable = PDal.GetDataTable(Query, Nothing)
+        XTable = PDal.GetDataTable(Query)
         DalX = PDal
         Qry = Query
         Cbo.Items.Clear()

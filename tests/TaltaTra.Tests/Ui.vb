@@ -1,0 +1,60 @@
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>Helpers that drive forms and close the dialogs a job shows.</summary>
+Public Module Ui
+    ''' <summary>Runs action; every modal form that opens meanwhile has its text read and is closed
+    ''' by answer, which gets the form and returns the DialogResult to close it with.</summary>
+    Public Function CloseDialogs(ByVal action As Action, Optional ByVal answer As Func(Of Form, DialogResult) = Nothing) As List(Of String)
+        Dim seen As New List(Of String)
+        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                   If f.Modal AndAlso Not known.Contains(f) Then
+                                       known.Add(f)
+                                       seen.Add(FormText(f))
+                                       f.DialogResult = If(answer Is Nothing, DialogResult.OK, answer(f))
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            action()
+        Finally
+            t.Stop()
+            t.Dispose()
+        End Try
+        Return seen
+    End Function
+
+    ''' <summary>The caption and every label or text box text of a form, joined.</summary>
+    Public Function FormText(ByVal f As Control) As String
+        Dim s As String = f.Text
+        For Each c As Control In f.Controls
+            s &= "|" & FormText(c)
+        Next
+        Return s
+    End Function
+
+    Public Function GetField(ByVal target As Object, ByVal name As String) As Object
+        Dim t As Type = target.GetType()
+        While t IsNot Nothing
+            Dim f As FieldInfo = t.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.IgnoreCase)
+            If f IsNot Nothing Then Return f.GetValue(target)
+            t = t.BaseType
+        End While
+        Throw New MissingFieldException(name)
+    End Function
+
+    Public Function Invoke(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
+        Dim t As Type = target.GetType()
+        While t IsNot Nothing
+            Dim m As MethodInfo = t.GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.DeclaredOnly)
+            If m IsNot Nothing Then Return m.Invoke(target, args)
+            t = t.BaseType
+        End While
+        Throw New MissingMethodException(name)
+    End Function
+End Module
