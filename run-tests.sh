@@ -1,15 +1,20 @@
 #!/bin/bash
-# Builds the program and its tests, then runs every test under Mono on an X display.
+# Builds the program, the SQL Server stand-in and the tests, starts the stand-in and an X display,
+# then runs every test under Mono.
 set -e
 cd "$(dirname "$0")"
-dotnet build tests/TaltaTra.Tests -c Release -nologo -v q
+dotnet build stubs/SqlServer -c Release -nologo -v q -clp:NoSummary\;ErrorsOnly
+dotnet build tests/TaltaTra.Tests -c Release -nologo -v q -clp:NoSummary\;ErrorsOnly
+PIDS=""
+trap 'kill $PIDS 2>/dev/null || true' EXIT
+dotnet stubs/SqlServer/bin/Release/net10.0/SqlServerStandIn.dll --run Master=src/Database/Next_Message.sql &
+PIDS="$PIDS $!"
 if [ -z "$DISPLAY" ]; then
-  Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &
-  XVFB=$!
-  trap 'kill $XVFB 2>/dev/null || true' EXIT
-  export DISPLAY=:99
-  sleep 1
+  Xvfb :98 -screen 0 1280x1024x24 >/dev/null 2>&1 &
+  PIDS="$PIDS $!"
+  export DISPLAY=:98
 fi
+sleep 2
 export LANG=en_IN.UTF-8 MONO_IOMAP=all
 cd tests/TaltaTra.Tests/bin/Release/net48
 mono ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe TaltaTra.Tests.dll -noappdomain

@@ -29,9 +29,11 @@ Public Module Ui
         Return seen
     End Function
 
-    ''' <summary>The caption and every label or text box text of a form, joined.</summary>
+    ''' <summary>The caption, a message box's text and every child control's text, joined.</summary>
     Public Function FormText(ByVal f As Control) As String
         Dim s As String = f.Text
+        Dim msg As Reflection.FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+        If msg IsNot Nothing Then s &= "|" & CStr(msg.GetValue(f))
         For Each c As Control In f.Controls
             s &= "|" & FormText(c)
         Next
