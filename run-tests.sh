@@ -13,6 +13,10 @@ if [ -z "$DISPLAY" ]; then
   Xvfb :98 -screen 0 1280x1024x24 >/dev/null 2>&1 &
   PIDS="$PIDS $!"
   export DISPLAY=:98
+  sleep 1
+  # A window manager makes forms active, which SendKeys needs.
+  matchbox-window-manager -use_titlebar no >/dev/null 2>&1 &
+  PIDS="$PIDS $!"
 fi
 sleep 2
 export LANG=en_IN.UTF-8 MONO_IOMAP=all

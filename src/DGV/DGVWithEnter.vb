@@ -93,7 +93,7 @@ Namespace DGV
             If e.KeyCode = Keys.Enter Then
                 e.Handled = True
                 SendKeys.Send("{TAB}")
-            ElseIf e.KeyCode = Keys.F4 Then
+            ElseIf e.KeyCode = Keys.F4 AndAlso TypeOf CurrentCell Is NumCell AndAlso CType(CurrentCell.OwningColumn, NumCol).CalculatorRequired Then
                 Dim calc As New OnLineCalculator2
                 calc.ShowDialog()
                 ' The result is written only when the calculator was not cancelled and the current

@@ -22,11 +22,12 @@ Namespace DGV
             Dim ctl As MaskedTextEditingControl = _
                 CType(DataGridView.EditingControl, MaskedTextEditingControl)
             ctl.MaxLength = col.MaxInputLength
-            ' Appending "" turns a Nothing value into empty text.
-            ctl.Text = Me.Value & ""
             ctl.PasswordChar = col.PasswordChar
             ctl.Mask = col.zMask
             ctl.PromptChar = col.zPromptChar
+            ' The text goes in after this column's mask, not through the mask of the column
+            ' edited before. Appending "" turns a Nothing value into empty text.
+            ctl.Text = Me.Value & ""
 
             ' In the last column the right-key flag is off, and in column 0 the left-key flag is
             ' off. Both are reset on every edit start.

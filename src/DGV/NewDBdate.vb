@@ -98,7 +98,7 @@ Public Class DBNextDateCol
             Return mEmptyDate
         End Get
         Set(Value As Boolean)
-
+            mEmptyDate = Value
         End Set
     End Property
     ''' <summary>
@@ -347,7 +347,14 @@ Public Class NewNextDateCell
         ctl.PromptChar = column.zPromptChar
         ' A new row's value is "", which leaves the mask showing only its literals.
         ctl.Text = Me.Value
+        ' F1 in the masked box opens the pop-up calendar for this cell.
+        AddHandler ctl.KeyDown, AddressOf OnTextKeyDown
+    End Sub
 
+    Public Overrides Sub DetachEditingControl()
+        ' The grid reuses the editing control, so the next cell attaches its own F1 handler.
+        RemoveHandler DataGridView.EditingControl.KeyDown, AddressOf OnTextKeyDown
+        MyBase.DetachEditingControl()
     End Sub
 
     Public Overrides ReadOnly Property EditType() As Type

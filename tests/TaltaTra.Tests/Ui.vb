@@ -15,7 +15,8 @@ Public Module Ui
                                    If f.Modal AndAlso Not known.Contains(f) Then
                                        known.Add(f)
                                        seen.Add(FormText(f))
-                                       f.DialogResult = If(answer Is Nothing, DialogResult.OK, answer(f))
+                                       Dim r As DialogResult = If(answer Is Nothing, DialogResult.OK, answer(f))
+                                       If r <> DialogResult.None AndAlso Not f.IsDisposed Then f.DialogResult = r
                                    End If
                                Next
                            End Sub
@@ -39,6 +40,13 @@ Public Module Ui
         Next
         Return s
     End Function
+
+    ''' <summary>Sends keys to a control as its KeyDown handlers see them.</summary>
+    Public Sub Press(ByVal c As Control, ParamArray keys() As Keys)
+        For Each k As Keys In keys
+            Invoke(c, "OnKeyDown", New KeyEventArgs(k))
+        Next
+    End Sub
 
     Public Function GetField(ByVal target As Object, ByVal name As String) As Object
         Dim t As Type = target.GetType()
