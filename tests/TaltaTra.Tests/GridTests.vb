@@ -69,4 +69,121 @@ Public Class GridTests
         Assert.Equal(3, g.CurrentCell.ColumnIndex)
         g.FindForm().Close()
     End Sub
+
+    <Fact>
+    Public Sub NumColFormatsClampsAndSuppressesZeroOnLeave()
+        Dim g As DGVWithEnter = NewGrid(New NumCol With {.MaximumValue = 1000, .MinimumValue = -50, .AllowNegative = True, .SuppressZero = True}, New TextCol)
+        Dim cases As New Dictionary(Of String, String) From {{"12.5", "12.50"}, {"1234.567", "1000.00"}, {"-80", "-50.00"}, {"0", ""}}
+        For Each c As KeyValuePair(Of String, String) In cases
+            g.CurrentCell = g(0, 0)
+            g(0, 0).Value = c.Key
+            g.CurrentCell = g(1, 0)
+            Assert.Equal(c.Value, g(0, 0).Value)
+        Next
+        g.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub ColumnsKeepAndShowTheirValues()
+        Dim combo As New ComboCol
+        combo.Items.Add("Cash")
+        Dim g As DGVWithEnter = NewGrid(New TextCol, New MaskedTextCol, New CalendarColumn, combo)
+        Dim day As New Date(2026, 12, 15)
+        g(0, 0).Value = "text"
+        g(1, 0).Value = "AB-12"
+        g(2, 0).Value = day
+        g(3, 0).Value = "Cash"
+        Assert.Equal("text", g(0, 0).FormattedValue)
+        Assert.Equal("AB-12", g(1, 0).FormattedValue)
+        Assert.Equal(day.ToShortDateString(), g(2, 0).FormattedValue)
+        Assert.Equal("Cash", g(3, 0).FormattedValue)
+        g.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub F4OpensTheCalculatorOnlyWhereTheNumColAsksForIt()
+        Dim g As DGVWithEnter = NewGrid(New NumCol With {.MaximumValue = 1000}, New NumCol With {.CalculatorRequired = False}, New TextCol)
+        Dim shown As List(Of String)
+        For Each col As Integer In {1, 2}
+            g.CurrentCell = g(col, 0)
+            shown = CloseDialogs(Sub() Press(g, Keys.F4))
+            Assert.Empty(shown)
+        Next
+        g.CurrentCell = g(0, 0)
+        shown = CloseDialogs(Sub() Press(g, Keys.F4), Function(calc)
+                                                           Press(calc, Keys.D7, Keys.Enter, Keys.Enter)
+                                                           Return DialogResult.None
+                                                       End Function)
+        Assert.Single(shown)
+        Assert.Equal(7.0, CDbl(g(0, 0).Value))
+        g.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub DateColumnRefusesADateOutsideItsRange()
+        Dim dateCol As New DBNextDateCol With {.zDateFormat = DBNextDateCol.eDateFormat.ddMMyyyy, .zProjectName = "Test"}
+        Dim g As DGVWithEnter = NewGrid(dateCol, New TextCol)
+        ' Mono's grid edits with its own text box, so the column's editing control is joined to the grid here.
+        Dim ctl As New NewNextEditingControl With {.EditingControlDataGridView = g, .Mask = dateCol.zMask}
+        ctl.PrepareEditingControlForEdit(True)
+        g.CurrentCell = g(0, 0)
+        ' Mono raises CellValidating only when its own editor closes, so the grid event is raised here.
+        Dim validate = Function(text As String) As Boolean
+                           ctl.Text = text
+                           Dim e As DataGridViewCellValidatingEventArgs = CType(Activator.CreateInstance(GetType(DataGridViewCellValidatingEventArgs),
+                               Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, New Object() {0, 0, text}, Nothing), DataGridViewCellValidatingEventArgs)
+                           Invoke(g, "OnCellValidating", e)
+                           Return e.Cancel
+                       End Function
+        Dim refused As Boolean
+        Dim shown As List(Of String) = CloseDialogs(Sub() refused = validate("01-01-1900"))
+        Assert.True(refused)
+        Assert.Contains("Date must be within", Assert.Single(shown))
+        Assert.False(validate("15-12-2026"))
+        g.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub XComboColumnFillsFromAQueryAndKeepsTheKey()
+        Dim d As TaltaTra.DatabaseObjects.DAL = DatabaseTests.NewDal()
+        DatabaseTests.Setup(d, "Create Table GridBranch (BranchID Int Primary Key, BranchName VarChar(20))",
+                            "Insert Into GridBranch Values (7, 'North')", "Insert Into GridBranch Values (9, 'South')")
+        Dim col As New XComboColumn
+        Dim g As DGVWithEnter = NewGrid(col, New TextCol)
+        col.FillCombo("Select BranchID, BranchName From GridBranch Order By BranchID", d)
+        Assert.Equal({"North", "South"}, col.Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray())
+        g.CurrentCell = g(0, 0)
+        g.BeginEdit(True)
+        CType(g.EditingControl, ComboBox).SelectedIndex = 1
+        g.CurrentCell = g(1, 0)
+        Assert.Equal(9, CInt(g(0, 0).Tag))
+        Assert.Equal("South", col(0, "BranchName"))
+        g.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub DBColumnMultyKeyLooksUpTheTypedCode()
+        Dim d As TaltaTra.DatabaseObjects.DAL = DatabaseTests.NewDal()
+        DatabaseTests.Setup(d, "Create Table GridItem (Code VarChar(10) Primary Key, Name VarChar(20))",
+                            "Insert Into GridItem Values ('A1', 'Alpha')", "Insert Into GridItem Values ('B2', 'Beta')")
+        Dim col As New DBColumnMultyKey With {.DAL = d, .AllowDuplicate = False, .DuplicateField = "Code", .ValidationType = TaltaTra.ValidateType.NeverValidate}
+        Dim g As DGVWithEnter = NewGrid(col, New TextCol)
+        col.AddValidation("Select Code, Name From GridItem Where 1 = 1", "Code", {"Code", "Name"}, {"Code", "Name"}, {60, 120}, Keys.F1, Initiate:=True)
+        Dim forced As Integer = 0, complete As Integer = 0
+        AddHandler col.ForcedValidation, Sub(s, r) forced += 1
+        AddHandler col.CompleteValidation, Sub(s, r) complete += 1
+        g(0, 0).Value = "B2"
+        Invoke(g, "OnCellEndEdit", New DataGridViewCellEventArgs(0, 0))
+        Assert.Equal("B2", g(0, 0).Tag)
+        Assert.Equal("Beta", col.GetValue("Name"))
+        Assert.Equal(1, forced)
+        Assert.Equal(1, complete)
+        ' The same code in another row is refused while AllowDuplicate is off.
+        g(0, 1).Value = "B2"
+        Invoke(g, "OnCellEndEdit", New DataGridViewCellEventArgs(0, 1))
+        Assert.Equal("", g(0, 1).Tag)
+        Assert.Equal("", col.GetValue("Name"))
+        Assert.Equal(2, forced)
+        g.FindForm().Close()
+    End Sub
 End Class
