@@ -15,7 +15,7 @@ if [ -z "$DISPLAY" ]; then
   export DISPLAY=:98
   sleep 1
   # A window manager makes forms active, which SendKeys needs.
-  matchbox-window-manager -use_titlebar no >/dev/null 2>&1 &
+  openbox >/dev/null 2>&1 &
   PIDS="$PIDS $!"
 fi
 sleep 2

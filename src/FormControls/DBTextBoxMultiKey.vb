@@ -288,15 +288,12 @@ Public Class DBTextBoxMultiKey
         M.FSX = FS
         M.HelpKey = HelpKey
         M.PopText = PopText
-        MasterForm = MasterForm
+        M.MasterFormX = pMasterForm
+        M.ButtonTextX = MasterText
+        MasterForm = pMasterForm
         Dim N As New MultiKey(M)
         MK.Clear()
         MultySelectionIdCollectionX.Clear()
-        If SelectAllRows = True Then
-            MsgBox("Find")
-        Else
-            MsgBox("Not Find")
-        End If
         If MultySelection = True Then
             Text = "All"
             ValidationType = ValidateType.NeverValidate
@@ -443,6 +440,7 @@ Public Class DBTextBoxMultiKey
         C.Size = New Size(16, Height)
         C.FlatAppearance.BorderSize = 0
         C.TextAlign = ContentAlignment.MiddleCenter
+        Parent.Controls.Add(C)
         If vCallMasterForm = True Then
             If vShowMasterBtn = True Then
                 C.Visible = True

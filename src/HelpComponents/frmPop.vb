@@ -297,12 +297,12 @@ Public Class frmPop
                     For i = 0 To LabelX.GetUpperBound(0)
                         ' LabelX and DsplFlds are parallel arrays, so a header matched in LabelX
                         ' gives the field name at the same index.
-                        If LabelX(i) = DataGridX.Columns(DataGridX.CurrentCell.ColumnIndex).HeaderText Then
+                        If LabelX(i) = DataGridX.Columns(X).HeaderText Then
                             cboFields.Tag = DsplFlds(i)
                             Exit For
                         End If
                     Next
-                    j = DataGridX.CurrentCell.ColumnIndex
+                    j = X
                     CurrentColX = j
                     DataViewX.RowFilter = "Convert(" & cboFields.Tag & ",'System.String')" & " LIKE '" & GlobalSrch & txtSearch.Text & "%'"
                 Catch
@@ -465,6 +465,18 @@ Public Class frmPop
         ' Convert(A,'System.String') LIKE 'x%' AND " becomes the term up to, but not including,
         ' "AND ".
         DataViewX.RowFilter = Mid(clause, 1, Len(clause) - 4) 'it returns a fltered data view.
+    End Sub
+    ''' <summary>
+    ''' Opens the master form that PopClass keeps in NewObject, as the DB text box's master button
+    ''' does, with the search text as its input.
+    ''' </summary>
+    Private Sub ButtonNewMaster_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonNewMaster.Click
+        NewObject.InputText = txtSearch.Text
+        NewObject.CallFromEntry = True
+        NewObject.ActiveControl = NewObject.ButtonAdd
+        NewObject.ShowDialog()
+        txtSearch.Text = NewObject.OutPutText
+        NewObject.BackToNormalMode(Nothing)
     End Sub
     Private Sub ExitX_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitX.Click
         B = False

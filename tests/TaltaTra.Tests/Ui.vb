@@ -9,13 +9,19 @@ Public Module Ui
     Public Function CloseDialogs(ByVal action As Action, Optional ByVal answer As Func(Of Form, DialogResult) = Nothing) As List(Of String)
         Dim seen As New List(Of String)
         Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Dim failure As Exception = Nothing
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                    If f.Modal AndAlso Not known.Contains(f) Then
                                        known.Add(f)
                                        seen.Add(FormText(f))
-                                       Dim r As DialogResult = If(answer Is Nothing, DialogResult.OK, answer(f))
+                                       Dim r As DialogResult = DialogResult.Cancel
+                                       Try
+                                           r = If(answer Is Nothing, DialogResult.OK, answer(f))
+                                       Catch ex As Exception
+                                           failure = ex
+                                       End Try
                                        If r <> DialogResult.None AndAlso Not f.IsDisposed Then f.DialogResult = r
                                    End If
                                Next
@@ -27,6 +33,7 @@ Public Module Ui
             t.Stop()
             t.Dispose()
         End Try
+        If failure IsNot Nothing Then Throw New Exception("A dialog's answer failed", failure)
         Return seen
     End Function
 
@@ -48,9 +55,17 @@ Public Module Ui
         Next
     End Sub
 
+    ''' <summary>A control of a form by name, found at any depth.</summary>
+    Public Function Find(Of T As Control)(ByVal root As Control, ByVal name As String) As T
+        Return CType(root.Controls.Find(name, True)(0), T)
+    End Function
+
+    ''' <summary>A field or property of any access, designer WithEvents members included.</summary>
     Public Function GetField(ByVal target As Object, ByVal name As String) As Object
         Dim t As Type = target.GetType()
         While t IsNot Nothing
+            Dim p As PropertyInfo = t.GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.DeclaredOnly)
+            If p IsNot Nothing AndAlso p.GetIndexParameters().Length = 0 Then Return p.GetValue(target)
             Dim f As FieldInfo = t.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.IgnoreCase)
             If f IsNot Nothing Then Return f.GetValue(target)
             t = t.BaseType
