@@ -17,7 +17,13 @@ Public Class GridTests
         f.Controls.Add(g)
         f.Show()
         g.DefaultRows = 2
-        Application.DoEvents()
+        ' SendKeys goes to the active window, so the test waits until the window manager activates the form.
+        f.Activate()
+        For i As Integer = 1 To 100
+            Application.DoEvents()
+            If Form.ActiveForm Is f Then Exit For
+            Threading.Thread.Sleep(20)
+        Next
         Return g
     End Function
 
