@@ -102,7 +102,7 @@ Public Class Form1
         End If
     End Sub
     
-    Private sub NextImageViewer1_ImageSave(sender As Object, e As EventArgs)
+    Private sub NextImageViewer1_ImageSave(sender As Object, e As EventArgs) Handles NextImageViewer1.ImageSave
         SaveImage(NextImageViewer1.ImageViewer.Image)
     End sub
 

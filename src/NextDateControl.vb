@@ -59,7 +59,7 @@ Public Class NextDateControl
             LabelNameX = value
         End Set
     End Property
-    Private Sub DBTextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
+    Private Sub DBTextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt.GotFocus
         ' The label is recoloured only when it has text, so the default empty label is never
         ' touched.
         If Not String.IsNullOrEmpty(LabelNameX.Text) Then
@@ -68,7 +68,7 @@ Public Class NextDateControl
         End If
     End Sub
 
-    Private Sub DBTextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
+    Private Sub DBTextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt.LostFocus
         If Not String.IsNullOrEmpty(LabelNameX.Text) Then
             LabelNameX.ForeColor = OldLabelFontColor
         End If
@@ -126,6 +126,9 @@ Public Class NextDateControl
         Me.Height = txt.Height + 5
         Me.Width = txt.Width
         Me.Controls.Add(txt)
+        ' The button opens the pop-up calendar, as F1 in the box does.
+        Me.Controls.Add(btn)
+        AddHandler btn.Click, AddressOf ButtonClick
         txt.SelectionStart = 0
     End Sub
     Overrides Property Font() As System.Drawing.Font

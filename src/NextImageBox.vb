@@ -141,7 +141,7 @@ Public Class NextImageBox
         If cbxImgExtension.SelectedIndex >= 0 Then
 
             FileExtension = cbxImgExtension.Text
-            If Val(lblFileName.Text & "") > 0 Then
+            If Val(lblFileName.Text.Length & "") > 0 Then
                 FileName = Nothing
                 FileName = Mid(lblFileName.Text, 1, lblFileName.Text.IndexOf(".")) & cbxImgExtension.Text
             End If

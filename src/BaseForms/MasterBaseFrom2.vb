@@ -181,9 +181,9 @@ Public Class MasterBaseFrom2
                 BaseRB1.Checked = True : BaseRB2.Checked = True : BaseRB3.Checked = True : BaseRB4.Checked = False
                 PanelOption.Enabled = True : BaseRB3.Focus() : Panel1.Enabled = False
             Case ButtonPrint.Name
-                Mode = "Print"
+                Mode = "Print" : ButtonClicked()
             Case ButtonRecordCancel.Name
-                Mode = "RecordCancel"
+                Mode = "RecordCancel" : ButtonClicked()
             Case ButtonCancel.Name
                 ' Zoomed or entry-called forms close at once, without a quit confirmation.
                 If Zoom Or CallFromEntry Then Me.Close() : Exit Sub
@@ -241,7 +241,11 @@ Public Class MasterBaseFrom2
     ''' adds a stack frame.
     ''' </summary>
     Private Sub ButtonClicked()
-        If Mode = "Edit" Then
+        If Mode = "" Then
+            ' Back in browse mode the toolbar, caption and panels return to their idle layout.
+            Mode2 = "" : AlterButtonI() : ClearText()
+            Panel1.Enabled = False : BaseBtnPanel.Enabled = True : ButtonAdd.Focus()
+        ElseIf Mode = "Edit" Then
             If ShowHelp() Then
             Else
                 BackToNormalMode()

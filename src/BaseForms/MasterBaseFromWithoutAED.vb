@@ -146,7 +146,8 @@ Public Class MasterBaseFromWithoutAED
         Else
           LastKeyEvent = Nothing
           If Zoom Or CallFromEntry Then
-            ButtonExit.PerformClick()
+            Me.Close()
+            Exit Sub
           End If
           ClearText()
         End If

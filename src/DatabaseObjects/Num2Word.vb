@@ -81,8 +81,9 @@ Public Class Num2Word
         While mynum.ToString().Length > 0 And mynum > 0
 
             If mynum \ 10000000 >= 1 Then ' Crore
-                a = Val(Mid(mynum \ 10000000, 1, 1) + "0") ' for Tenthes Place
-                b = Val(Mid(mynum \ 10000000, 2, 1))    ' for Single Digit Place
+                ' A group up to 20 has its own word; above that it is a tens word and a units word.
+                a = IIf(mynum \ 10000000 > 20, ((mynum \ 10000000) \ 10) * 10, mynum \ 10000000) ' for Tenthes Place
+                b = IIf(mynum \ 10000000 > 20, (mynum \ 10000000) Mod 10, 0)    ' for Single Digit Place
 
                 If a > 0 Then
                     If myfunc <> "" Then
@@ -92,16 +93,14 @@ Public Class Num2Word
                 End If
 
                 If b > 0 Then
-                    If myfunc <> "" Then
-                        myfunc = myfunc + " "
-                    End If
                     myfunc = myfunc + Words(b) + " "
                 End If
-                myfunc = myfunc + Words(mynum \ 10000000) + " Crore "
+                myfunc = myfunc + "Crore "
                 mynum = mynum Mod 10000000
             ElseIf mynum \ 100000 >= 1 Then 'Lakhs
-                a = Val(Mid(mynum \ 100000, 1, 1) + "0")
-                b = Val(Mid(mynum \ 100000, 2, 1))
+                ' A group up to 20 has its own word; above that it is a tens word and a units word.
+                a = IIf(mynum \ 100000 > 20, ((mynum \ 100000) \ 10) * 10, mynum \ 100000)
+                b = IIf(mynum \ 100000 > 20, (mynum \ 100000) Mod 10, 0)
 
                 If a > 0 Then
                     If myfunc <> "" Then
@@ -111,16 +110,14 @@ Public Class Num2Word
                 End If
 
                 If b > 0 Then
-                    If myfunc <> "" Then
-                        myfunc = myfunc + " "
-                    End If
                     myfunc = myfunc + Words(b) + " "
                 End If
-                myfunc = myfunc + Words(mynum \ 100000) + " Lakh "
+                myfunc = myfunc + "Lakh "
                 mynum = mynum Mod 100000
             ElseIf mynum \ 1000 >= 1 Then ' Thousand
-                a = Val(Mid(mynum \ 1000, 1, 1) + "0")
-                b = Val(Mid(mynum \ 1000, 2, 1))
+                ' A group up to 20 has its own word; above that it is a tens word and a units word.
+                a = IIf(mynum \ 1000 > 20, ((mynum \ 1000) \ 10) * 10, mynum \ 1000)
+                b = IIf(mynum \ 1000 > 20, (mynum \ 1000) Mod 10, 0)
 
                 If a > 0 Then
                     If myfunc <> "" Then
@@ -130,12 +127,9 @@ Public Class Num2Word
                 End If
 
                 If b > 0 Then
-                    If myfunc <> "" Then
-                        myfunc = myfunc + " "
-                    End If
                     myfunc = myfunc + Words(b) + " "
                 End If
-                myfunc = myfunc + Words(mynum \ 1000) + " Thousand "
+                myfunc = myfunc + "Thousand "
                 mynum = mynum Mod 1000
             ElseIf mynum \ 100 >= 1 Then ' Hundred
                 myfunc = myfunc + Words(mynum \ 100) + " Hundred "
@@ -150,7 +144,7 @@ Public Class Num2Word
                 kk = mynum.ToString().EndsWith("0")
 
                 myfunc = myfunc + Words((mynum \ 10) * 10) + " "
-                mynum = mynum \ 10
+                mynum = mynum Mod 10
                 If kk = True Then
                     Exit While
                 End If

@@ -603,6 +603,8 @@ Public Class MaskDate
     End Sub
 
     Private Sub OnTextKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+        ' F1 opens the pop-up calendar.
+        If e.KeyCode = Keys.F1 Then ButtonClick(sender, e)
     End Sub
 
     Private Sub OnMskKeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
@@ -721,13 +723,13 @@ Public Class MaskDate
             'set the calendar to top of the form
             Parent.Controls.Item(myCalender.Name).BringToFront()
 
-            ' The first click loads today's date via CStr, using the culture's short date pattern.
-            ' Later clicks take the calendar's current selection.
+            ' The first click loads today's date, later clicks the calendar's current selection,
+            ' both in the box's own format so the mask keeps the right year.
             If Not myButtonFirstClick Then
-                Text = CStr(Date.Today)
+                Text = Format(Date.Today, zSayFormat)
                 myButtonFirstClick = True
             Else
-                Text = CStr(myCalender.SelectionStart)
+                Text = Format(myCalender.SelectionStart, zSayFormat)
             End If
 
             SetCalenderLocation()

@@ -147,7 +147,8 @@ Public Class NumericTextObject
         If Text.Trim.Length = MaxLength Then
             ValStr = e.KeyChar
         Else
-            ValStr = Text.Insert(SelectionStart, e.KeyChar)
+            ' A selection is replaced by the key, so its text does not count.
+            ValStr = Text.Remove(SelectionStart, SelectionLength).Insert(SelectionStart, e.KeyChar)
         End If
         ' Val reads only the leading number, so "12a" counts as 12. The default maximum is 0,
         ' which refuses any key that makes the value positive. The minimum is not checked while
@@ -200,8 +201,8 @@ Public Class NumericTextObject
                     System.Windows.Forms.SendKeys.Send("{End}")
                 End If
             End If
-        Else
-
+        ElseIf Not (SuppressZero And Text = "") Then
+            ' A zero blanked by SuppressZero stays blank.
             Text = Format(Val(Text), TextFormatx)
         End If
 

@@ -11,7 +11,15 @@ Public Module Ui
         Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
         Dim failure As Exception = Nothing
         Dim t As New Timer With {.Interval = 50}
+        Dim deadline As Date = Now.AddSeconds(20)
         AddHandler t.Tick, Sub()
+                               ' A dialog that does not close fails the test instead of hanging it.
+                               If Now > deadline AndAlso failure Is Nothing Then
+                                   failure = New TimeoutException("A dialog stayed open")
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
+                                       f.DialogResult = DialogResult.Cancel
+                                   Next
+                               End If
                                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                    If f.Modal AndAlso Not known.Contains(f) Then
                                        known.Add(f)
