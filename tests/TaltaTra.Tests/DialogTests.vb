@@ -70,8 +70,10 @@ Public Class DialogTests
         Dim pwd As New TaltaTra.DBPasswordBox
         Dim panel As New TaltaTra.xPanel With {.Top = 120}
         Dim button As New NextButton With {.RestImage = New Bitmap(4, 4), .HOverImage = New Bitmap(4, 4), .PressedImage = New Bitmap(4, 4), .Left = 300}
-        f.Controls.AddRange({pwd, panel, button})
+        Dim combo As New dbCombo With {.Left = 300, .Top = 100}
+        f.Controls.AddRange({pwd, panel, button, combo})
         f.Show()
+        Assert.Equal(10.0F, combo.Font.Size)
         pwd.SetLabel1("User")
         pwd.SetLabel2("Password")
         pwd.DefaultPassword("secret")

@@ -74,6 +74,17 @@ Public Class HelpTests
                           End Function))
     End Sub
 
+    ''' <summary>In a multi-select pop-up, Enter ticks rows 1 and 3 and Escape returns.</summary>
+    Private Shared Function TickFirstAndThird(ByVal f As Form) As DialogResult
+        Dim g As DataGridView = Grid(f)
+        For Each r As Integer In {0, 2}
+            g.CurrentCell = g(2, r)
+            Press(f, Keys.Enter)
+        Next
+        Press(f, Keys.Escape)
+        Return DialogResult.None
+    End Function
+
     <Fact>
     Public Sub MultiSelectTicksRowsAndComboStyleSitsUnderTheCaller()
         Dim p As New PopClass With {.ComboStyleOn = True}
@@ -83,13 +94,7 @@ Public Class HelpTests
         Assert.True(CloseDialogs(Sub() p.ZShowPop("Pick", dv, fields, fields, {5, 20}, "Name", Top:=200, Left:=150, MultiSelection:=True),
                                  Function(f)
                                      place = f.Location
-                                     Dim g As DataGridView = Grid(f)
-                                     For Each r As Integer In {0, 2}
-                                         g.CurrentCell = g(2, r)
-                                         Press(f, Keys.Enter)
-                                     Next
-                                     Press(f, Keys.Escape)
-                                     Return DialogResult.None
+                                     Return TickFirstAndThird(f)
                                  End Function).Count = 1)
         Assert.Equal(New Point(150, 200), place)
         Assert.Equal({True, False, True}, dv.Table.Rows.Cast(Of DataRow).Select(Function(r) CBool(r("Select"))).ToArray())
@@ -194,15 +199,7 @@ Public Class HelpTests
         Dim box As DBTextBoxMultiKey = NewBox()
         box.MultySelection = True
         box.AddValidation("Select ID, Name From HelpLedger Where 1 = 1", "Name", {"ID", "Name"}, {"ID", "Name"}, {5, 20}, Keys.F1)
-        CloseDialogs(Sub() Press(box, Keys.F1), Function(f)
-                                                     Dim g As DataGridView = Grid(f)
-                                                     For Each r As Integer In {0, 2}
-                                                         g.CurrentCell = g(2, r)
-                                                         Press(f, Keys.Enter)
-                                                     Next
-                                                     Press(f, Keys.Escape)
-                                                     Return DialogResult.None
-                                                 End Function)
+        CloseDialogs(Sub() Press(box, Keys.F1), AddressOf TickFirstAndThird)
         Assert.Equal("(1, 3)", box.MultySelectedIDs)
         Assert.Equal("Selected", box.Text)
         CloseDialogs(Sub() box.FindForm().Close(), Function(d) DialogResult.Cancel)
