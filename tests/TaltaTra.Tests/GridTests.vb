@@ -127,7 +127,8 @@ Public Class GridTests
 
     <Fact>
     Public Sub DateColumnRefusesADateOutsideItsRange()
-        Dim dateCol As New DBNextDateCol With {.zDateFormat = DBNextDateCol.eDateFormat.ddMMyyyy, .zProjectName = "Test"}
+        Dim dateCol As New DBNextDateCol With {.zDateFormat = DBNextDateCol.eDateFormat.ddMMyyyy, .zProjectName = "Test", .zEmptyDate = True}
+        Assert.True(CType(dateCol.Clone(), DBNextDateCol).zEmptyDate)
         Dim g As DGVWithEnter = NewGrid(dateCol, New TextCol)
         ' Mono's grid edits with its own text box, so the column's editing control is joined to the grid here.
         Dim ctl As New NewNextEditingControl With {.EditingControlDataGridView = g, .Mask = dateCol.zMask}
@@ -190,6 +191,18 @@ Public Class GridTests
         Assert.Equal("", g(0, 1).Tag)
         Assert.Equal("", col.GetValue("Name"))
         Assert.Equal(2, forced)
+        ' Under AlwaysValidate a code not found opens the help searching for what was typed.
+        col.ValidationType = TaltaTra.ValidateType.AlwaysValidate
+        g(0, 1).Value = "A"
+        Dim listed As Integer
+        CloseDialogs(Sub() Invoke(g, "OnCellEndEdit", New DataGridViewCellEventArgs(0, 1)), Function(f)
+                                                                                               listed = Find(Of DataGridView)(f, "DataGridX").Rows.Count
+                                                                                               Press(f, Keys.Enter)
+                                                                                               Return DialogResult.None
+                                                                                           End Function)
+        Assert.Equal(1, listed)
+        Assert.Equal("A1", g(0, 1).Tag)
+        Assert.Equal("Alpha", col.GetValue("Name"))
         g.FindForm().Close()
     End Sub
 End Class
