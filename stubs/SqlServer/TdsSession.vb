@@ -19,8 +19,9 @@ Public Class TdsSession
         Dim s As New TdsSession(client)
         Try
             s.Run()
-        Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is EndOfStreamException
-            ' The client went away.
+        Catch ex As Exception
+            ' The client went away, or sent what is not served: only this connection ends.
+            If Not TypeOf ex Is IOException Then Console.Error.WriteLine(ex.Message)
         Finally
             If s.Db IsNot Nothing Then s.Db.Dispose()
             client.Close()
@@ -133,8 +134,9 @@ Public Class TdsSession
             Next
             ' A batch that changed rows reports their count as an INSERT, UPDATE or DELETE does.
             If results.Count = 0 Then w.Done(&H10, rows, &HC3) Else w.Done(0, 0)
-        Catch ex As ServerError
-            w.ErrorToken(ex.Number, ex.Severity, ex.Message)
+        Catch ex As Exception
+            Dim se As ServerError = If(TryCast(ex, ServerError), New ServerError(50000, 16, ex.Message))
+            w.ErrorToken(se.Number, se.Severity, se.Message)
             w.Done(&H2, 0)
         End Try
     End Sub
