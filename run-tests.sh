@@ -18,7 +18,8 @@ if [ -z "$DISPLAY" ]; then
   openbox >/dev/null 2>&1 &
   PIDS="$PIDS $!"
 fi
-sleep 2
+# Wait until the stand-in accepts connections.
+for i in $(seq 1 60); do (exec 3<>/dev/tcp/127.0.0.1/1433) 2>/dev/null && break; sleep 0.5; done
 export LANG=en_IN.UTF-8 MONO_IOMAP=all
 cd tests/TaltaTra.Tests/bin/Release/net48
 mono ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe TaltaTra.Tests.dll -noappdomain
