@@ -348,6 +348,7 @@ Public Class NewNextDateCell
         ' A new row's value is "", which leaves the mask showing only its literals.
         ctl.Text = Me.Value
         ' F1 in the masked box opens the pop-up calendar for this cell.
+        RemoveHandler ctl.KeyDown, AddressOf OnTextKeyDown
         AddHandler ctl.KeyDown, AddressOf OnTextKeyDown
     End Sub
 
