@@ -71,11 +71,13 @@ Public Class SqliteSession
         Try
             Using cmd As SqliteCommand = Cnn.CreateCommand()
                 cmd.CommandText = Translate(sql)
+                ' The count is read after disposal, when every statement of the batch has run.
                 Dim rdr As SqliteDataReader = cmd.ExecuteReader()
-                Do
-                    If rdr.FieldCount > 0 Then results.Add(ReadResult(rdr))
-                Loop While rdr.NextResult()
-                rdr.Dispose()
+                Using rdr
+                    Do
+                        If rdr.FieldCount > 0 Then results.Add(ReadResult(rdr))
+                    Loop While rdr.NextResult()
+                End Using
                 rowsAffected = Math.Max(rdr.RecordsAffected, 0)
             End Using
             CheckForeignKeys(sql)
@@ -92,11 +94,14 @@ Public Class SqliteSession
     Private Function ReadResult(ByVal rdr As SqliteDataReader) As ResultSet
         Dim rs As New ResultSet
         Dim schema As DataTable = rdr.GetSchemaTable()
+        Dim tableInfo As New Dictionary(Of String, List(Of Object()))
         For i As Integer = 0 To rdr.FieldCount - 1
             rs.Names.Add(rdr.GetName(i))
-            ' The reader drops "(18,2)" from a declared type, so a table column's type is read whole.
+            ' The reader drops "(18,2)" from a declared type, so a table column's type is read whole,
+            ' once a table.
             Dim table As String = schema.Rows(i)("BaseTableName").ToString(), column As String = schema.Rows(i)("BaseColumnName").ToString()
-            Dim declared As Object() = If(table = "", Nothing, Rows("PRAGMA table_info(""" & table.Replace("""", """""") & """)").FirstOrDefault(Function(r) String.Equals(CStr(r(1)), column, StringComparison.OrdinalIgnoreCase)))
+            If table <> "" AndAlso Not tableInfo.ContainsKey(table) Then tableInfo(table) = Rows("PRAGMA table_info(""" & table.Replace("""", """""") & """)")
+            Dim declared As Object() = If(table = "", Nothing, tableInfo(table).FirstOrDefault(Function(r) String.Equals(CStr(r(1)), column, StringComparison.OrdinalIgnoreCase)))
             rs.DeclaredTypes.Add(If(declared Is Nothing, "", CStr(declared(2))))
         Next
         While rdr.Read()
@@ -116,7 +121,8 @@ Public Class SqliteSession
             While i < sql.Length AndAlso depth > 0
                 If sql(i) = "("c Then depth += 1
                 If sql(i) = ")"c Then depth -= 1
-                If sql(i) = "'"c Then i = sql.IndexOf("'"c, i + 1)
+                ' A string literal is skipped whole; one left open ends the scan.
+                If sql(i) = "'"c Then i = If(sql.IndexOf("'"c, i + 1) < 0, sql.Length - 1, sql.IndexOf("'"c, i + 1))
                 i += 1
             End While
             Dim inner As String = sql.Substring(m.Index + m.Length, i - 1 - (m.Index + m.Length))
