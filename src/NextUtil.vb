@@ -49,7 +49,7 @@ Public Class NextUtil
         number(16) = "Sixteen "
         number(17) = "Seventeen "
         number(18) = "Eighteen "
-        number(19) = "Ninteen "
+        number(19) = "Nineteen "
         number(20) = "Twenty "
         number(21) = "Thirty "
         number(22) = "Forty "

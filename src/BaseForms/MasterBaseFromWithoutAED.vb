@@ -230,7 +230,7 @@ Public Class MasterBaseFromWithoutAED
     If ConfirmationMsg = True Then
       Select Case MsgID
         Case MsgType.RecordCancelConfirmation
-          Msg = MessageBox.Show("Cencel?", ProjectNameX, MessageBoxButtons.YesNo, MessageBoxIcon.None, MessageBoxDefaultButton.Button1)
+          Msg = MessageBox.Show("Cancel?", ProjectNameX, MessageBoxButtons.YesNo, MessageBoxIcon.None, MessageBoxDefaultButton.Button1)
           Exit Function
 
         Case MsgType.RecordCanceled

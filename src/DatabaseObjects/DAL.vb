@@ -130,8 +130,8 @@ Public Class DAL
                                 With cmd
                                     .CommandText = pQueryCollection(iRecord).ToString
                                 End With
+                                cmd.ExecuteNonQuery()
                             End If
-                            cmd.ExecuteNonQuery()
                         Next
                     End If
                     NeedToRollBack.Commit()
@@ -299,8 +299,8 @@ Public Class DAL
                                 With cmd
                                     .CommandText = pQueryCollection(iRecord).ToString
                                 End With
+                                cmd.ExecuteNonQuery()
                             End If
-                            cmd.ExecuteNonQuery()
                         Next
                     End If
                     Record_Manipulation_Without_Transaction = True

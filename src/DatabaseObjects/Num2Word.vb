@@ -56,7 +56,7 @@ Public Class Num2Word
             Case 19 : Words = "Nineteen"
             Case 20 : Words = "Twenty"
             Case 30 : Words = "Thirty"
-            Case 40 : Words = "Fourty"
+            Case 40 : Words = "Forty"
             Case 50 : Words = "Fifty"
             Case 60 : Words = "Sixty"
             Case 70 : Words = "Seventy"

@@ -78,7 +78,8 @@ Public Class DatabaseTests
         Setup(d, "Create Table AcGroup (GroupName VarChar(20) Not Null Constraint PK_AcGroup_GroupName Primary Key)",
               "Create Table Ledger (LedgerCode VarChar(10) Not Null Primary Key, LedgerName VarChar(40) Not Null, GroupName VarChar(20) References AcGroup (GroupName))",
               "Insert Into AcGroup Values ('Cash')")
-        Assert.True(d.Record_Manipulation(Batch("Insert Into Ledger Values ('L1', 'Petty', 'Cash')")))
+        Assert.True(d.Record_Manipulation(Batch("", "Insert Into Ledger Values ('L1', 'Petty', 'Cash')", "", "Insert Into Ledger Values ('L5', 'Bank', 'Cash')")))
+        Assert.Equal("2", d.GetValue("Select Count(*) From Ledger"))
         Dim cases As New Dictionary(Of String, String) From {
             {"Insert Into Ledger Values ('L1', 'Again', 'Cash')", "Ledger Code Already exist"},
             {"Insert Into Ledger Values ('L3', Null, 'Cash')", "Ledger can not left blank"},
@@ -97,7 +98,7 @@ Public Class DatabaseTests
         Dim d As DAL = NewDal()
         Setup(d, "Create Table DalTrans (Id Int Not Null Primary Key)")
         Dim tr As SqlTransaction = d.CreateTrans()
-        Assert.True(d.Record_Manipulation_Without_Transaction(Batch("Insert Into DalTrans Values (1)"), tr))
+        Assert.True(d.Record_Manipulation_Without_Transaction(Batch("", "Insert Into DalTrans Values (1)", ""), tr))
         Assert.Equal("1", d.GetValue("Select Count(*) From DalTrans", tr))
         tr.Rollback()
         Assert.Equal("0", d.GetValue("Select Count(*) From DalTrans"))

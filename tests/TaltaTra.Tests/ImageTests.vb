@@ -15,11 +15,16 @@ Public Class ImageTests
         Assert.Single(CloseDialogs(Sub() CType(GetField(c, "tsbOpen"), ToolStripButton).PerformClick(), Press("Open")))
     End Sub
 
-    ''' <summary>Answers Mono's file dialog with one of its buttons (closing it any other way hangs Mono).</summary>
+    ''' <summary>Answers Mono's file dialog with one of its buttons (closing it any other way hangs Mono), a second
+    ''' after it opens: closing it while its thumbnail thread still runs deadlocks Mono.</summary>
     Private Shared Function Press(ByVal button As String) As Func(Of Form, DialogResult)
         Return Function(f)
                    Dim b As Button = f.Controls.OfType(Of Button).First(Function(x) x.Text.Replace("&", "") = button)
-                   f.BeginInvoke(Sub() b.PerformClick())
+                   Dim t As New Timer With {.Interval = 1000, .Enabled = True}
+                   AddHandler t.Tick, Sub()
+                                          t.Dispose()
+                                          b.PerformClick()
+                                      End Sub
                    Return DialogResult.None
                End Function
     End Function

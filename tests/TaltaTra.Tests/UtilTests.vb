@@ -10,9 +10,10 @@ Public Class UtilTests
     Public Sub Num2WordSpellsEachGroup()
         Assert.Equal("Rupees Thirty Four only", Words(34))
         Assert.Equal("Rupees Fifteen only", Words(15))
+        Assert.Equal("Rupees Nineteen Thousand Forty only", Words(19040))
         Assert.Equal("Rupees One Thousand only", Words(1000))
         Assert.Equal("Rupees Twenty Five Lakh only", Words(2500000))
-        Assert.Equal("Rupees One Crore Twenty Three Lakh Fourty Five Thousand Six Hundred Seventy Eight only", Words(12345678))
+        Assert.Equal("Rupees One Crore Twenty Three Lakh Forty Five Thousand Six Hundred Seventy Eight only", Words(12345678))
         Assert.Equal("Rupees One Thousand Two Hundred Thirty Four And Fifty Paisa only", Words(1234.5))
     End Sub
 
@@ -21,6 +22,7 @@ Public Class UtilTests
         Dim u As New TaltaTra.NextUtil
         Assert.Equal("One crores Twenty Three lakhs Forty Five thousand Six hundred Seventy Eight only", u.Numeric2Word(12345678).Trim())
         Assert.Equal("Rupees One thousand Two hundred Thirty Four and paise Fifty only", u.Numeric2Word(1234.5).Trim())
+        Assert.Equal("Rupees Nineteen and paise Forty only", u.Numeric2Word(19.4).Trim())
         Assert.Equal(14.0, u.EvaluateExpression("2+3*4"))
         Assert.Equal(20.0, u.EvaluateExpression("(2 + 3) * 4"))
         Assert.Equal(120.0, u.Factorial(5))
