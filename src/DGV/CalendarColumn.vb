@@ -26,10 +26,8 @@ Namespace DGV
 
                 ' Ensure that the cell used for the template is a CalendarCell.
                 If value IsNot Nothing AndAlso _
-                    Not value.[GetType]().IsAssignableFrom(GetType(CalendarCell)) _
+                    Not GetType(CalendarCell).IsAssignableFrom(value.[GetType]()) _
                     Then
-                    ' IsAssignableFrom passes only CalendarCell or a type CalendarCell derives
-                    ' from. Subclasses of CalendarCell are rejected here.
                     Throw New InvalidCastException("Must be a CalendarCell")
                 End If
                 MyBase.CellTemplate = value

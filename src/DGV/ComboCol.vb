@@ -61,10 +61,8 @@ Namespace DGV
 
                 ' Ensure that the cell used for the template is a ComboCell.
                 If value IsNot Nothing AndAlso _
-                    Not value.[GetType]().IsAssignableFrom(GetType(ComboCell)) _
+                    Not GetType(ComboCell).IsAssignableFrom(value.[GetType]()) _
                     Then
-                    ' Subclasses of ComboCell are rejected as well, for the same IsAssignableFrom
-                    ' reason as in CalendarColumn.
                     Throw New InvalidCastException("Must be a ComboCell")
                 End If
                 MyBase.CellTemplate = value

@@ -200,7 +200,7 @@ Partial Public Class DBColumnMultyKey
                     ' MasterHelpKeysX always has 11 slots, so this test is always true. Slot i
                     ' pairs with MK(i) and MasterForms(i) by position.
                     If MasterHelpKeysX.Length > 0 Then
-                        If e.KeyCode = MasterHelpKeysX(i) Then
+                        If e.KeyCode = MasterHelpKeysX(i) And CallMasterFormX Then
                             MasterForm = MasterForms(i)
                             Call MasterCall()
                             dgvE = DataGridView
@@ -478,6 +478,7 @@ Partial Public Class DBColumnMultyKey
             ' The master form only returns display text. The lookup below fetches the full row so
             ' the Tag gets the record's first column.
             DataGridView(Name, DataGridView.CurrentCell.RowIndex).Value = MasterForm.OutPutText
+            If DataGridView.EditingControl IsNot Nothing Then DataGridView.EditingControl.Text = MasterForm.OutPutText
             MasterForm.BackToNormalMode(Nothing)
             DataGridView.Focus()
             If MK.Count <> 0 Then
@@ -488,12 +489,14 @@ Partial Public Class DBColumnMultyKey
                 Qx = Qx + MK.Item(0).ThisFld + ") = '" + Replace(DataGridView.Item(Name, DataGridView.CurrentCell.RowIndex).EditedFormattedValue & "", "'", "''") & "'"
                 Qx = Qx + NotInString(DataGridView.CurrentCell.RowIndex)
                 Dr = DalX.SQLReader(Qx)
-                ' When nothing matches, Tag, HasData and DataWith keep their earlier values.
+                ' When nothing matches, the Tag is cleared and GetValue returns "".
                 If Dr.HasRows Then
                     DataGridView(Name, DataGridView.CurrentCell.RowIndex).Value = Dr.Item(MK.Item(0).ThisFld)
                     DataGridView(Name, DataGridView.CurrentCell.RowIndex).Tag = Dr.Item(0)
                     HasData = True
                     DataWith = "DR"
+                Else
+                    DataGridView(Name, DataGridView.CurrentCell.RowIndex).Tag = "" : HasData = False
                 End If
             End If
             RaiseEvent ForcedValidation(Me, DataGridView.CurrentCell.RowIndex)

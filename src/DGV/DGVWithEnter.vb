@@ -105,7 +105,7 @@ Namespace DGV
         End Sub
 
         Private Sub DgvWithEnter1_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
-            If zDeleteRowOnDelKey AndAlso e.KeyCode = Keys.Delete AndAlso CurrentRow IsNot Nothing Then
+            If zDeleteRowOnDelKey AndAlso e.KeyCode = Keys.Delete AndAlso CurrentRow IsNot Nothing AndAlso Not CurrentRow.IsNewRow Then
                 Rows.RemoveAt(CurrentRow.Index)
             End If
         End Sub

@@ -43,7 +43,7 @@ Public Class TextCol : Inherits DataGridViewColumn
         Set(ByVal value As DataGridViewCell)
             ' Nothing passes unchecked. Any other value that fails the type test throws an
             ' InvalidCastException.
-            If value IsNot Nothing AndAlso Not value.[GetType]().IsAssignableFrom(GetType(TextCell)) Then
+            If value IsNot Nothing AndAlso Not GetType(TextCell).IsAssignableFrom(value.[GetType]()) Then
                 Throw New InvalidCastException("Must be a TextCell")
             End If
             MyBase.CellTemplate = value
@@ -274,6 +274,7 @@ Public Class XComboColumn : Inherits DataGridViewComboBoxColumn
     ''' </summary>
     Private MyOwiningGrid As New DataGridView
     Private MyEditingCtl As New DataGridViewComboBoxEditingControl
+    Private NoEditingCtl As New DataGridViewComboBoxEditingControl
     Private DT As New DataTable("DT")
     Private DTIndex As New DataTable("DTIndex")
     Private B As New Button
@@ -345,6 +346,8 @@ Public Class XComboColumn : Inherits DataGridViewComboBoxColumn
 
     Private Sub DG_CellEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
         If e.ColumnIndex = Me.Index Then
+            ' Until this cell's editor shows, no earlier cell's selection is read on leave.
+            MyEditingCtl = NoEditingCtl
         End If
     End Sub
     ''' <summary>
@@ -389,7 +392,7 @@ Public Class XComboColumn : Inherits DataGridViewComboBoxColumn
     End Sub
     ''' <summary>
     ''' Returns "" for a row with no recorded choice. The stored position indexes the current DT,
-    ''' which Button_Click reloads without touching DTIndex or cell Tags.
+    ''' and Button_Click finds it again after a reload.
     ''' </summary>
     Default ReadOnly Property FieldValue(ByVal RowIndex As Integer, ByVal FieldName As String)
         Get
@@ -448,6 +451,16 @@ Public Class XComboColumn : Inherits DataGridViewComboBoxColumn
         Me.Items.Clear()
         For Each R In DT.Rows
             Items.Add(R.Item(1))
+        Next
+        ' Each row's stored position is found again from the key in its cell Tag. A row whose key
+        ' is gone loses its choice.
+        For Each R In DTIndex.Select()
+            Dim Key As Object = MyOwiningGrid.Item(Me.Index, CInt(R.Item("RowIndex"))).Tag
+            Dim Pos As Integer = -1
+            For I As Integer = 0 To DT.Rows.Count - 1
+                If Object.Equals(DT.Rows(I).Item(0), Key) Then Pos = I
+            Next
+            If Pos < 0 Then R.Delete() Else R.Item("SelIndex") = Pos
         Next
     End Sub
 

@@ -74,7 +74,7 @@ Namespace DGV
             End Get
             Set(value As DataGridViewCell)
                 If value IsNot Nothing AndAlso _
-                  Not value.GetType().IsAssignableFrom(GetType(MaskedTextCell)) Then
+                  Not GetType(MaskedTextCell).IsAssignableFrom(value.GetType()) Then
                     Throw New InvalidCastException("Must be a TextCell")
                 End If
                 MyBase.CellTemplate = value

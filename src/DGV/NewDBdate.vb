@@ -23,9 +23,9 @@ Public Class DBNextDateCol
         End Get
         Set(value As DataGridViewCell)
 
-            ' A null template is accepted. Otherwise the template's type must be NewNextDateCell
-            ' or one of its base types. A subclass of NewNextDateCell is rejected.
-            If (Not value Is Nothing) AndAlso Not value.GetType().IsAssignableFrom(GetType(NewNextDateCell)) Then
+            ' A null template is accepted. Otherwise the template must be a NewNextDateCell or a
+            ' subclass of it.
+            If (Not value Is Nothing) AndAlso Not GetType(NewNextDateCell).IsAssignableFrom(value.GetType()) Then
                 Throw New InvalidCastException("Must be a NewNextDateCell")
             End If
             MyBase.CellTemplate = value
@@ -46,17 +46,13 @@ Public Class DBNextDateCol
     Public zSayFormat As String = "dd/MMM/yyyy"
     Private ProjectName As String = ""
     Public mEmptyDate As Boolean = False
-    ''' <summary>
-    ''' Both bounds are parsed with the current culture when the column is constructed, so they are
-    ''' read day-first only under a day-first culture.
-    ''' </summary>
-    Private sDate As DateTime = Convert.ToDateTime("01/04/1953")
-    Private eDate As DateTime = Convert.ToDateTime("31/03/2098")
+    Private sDate As DateTime = New DateTime(1953, 4, 1)
+    Private eDate As DateTime = New DateTime(2098, 3, 31)
     Private dtFormat As eDateFormat = eDateFormat.ddMMyy
     Private sMaskSeparator As eMaskSeparator = eMaskSeparator.Hyphen
     ''' <summary>
-    ''' This mask and zSayFormat keep their declared values until zDateFormat or zMaskSeparator is
-    ''' assigned, because only those setters call SetDateFormat.
+    ''' The constructor and the zDateFormat and zMaskSeparator setters rebuild this mask and
+    ''' zSayFormat through SetDateFormat.
     ''' </summary>
     Private sMask As String = "00/00/0000"
     Private vPromptChar As Char = " "
@@ -255,6 +251,7 @@ Public Class DBNextDateCol
     End Property
     Public Sub New()
         MyBase.New(New NewNextDateCell)
+        SetDateFormat()
 
     End Sub
 

@@ -22,6 +22,10 @@ Public Class NewNextEditingControl
     End Sub
 
     Private dataGridViewControl As DataGridView
+    ''' <summary>
+    ''' The form's AutoValidate before Alt + C switched it off, put back when focus has left.
+    ''' </summary>
+    Private AutoValidateBeforeAltC As AutoValidate?
 
     Property EditingControlDataGridView() As DataGridView _
            Implements IDataGridViewEditingControl.EditingControlDataGridView
@@ -158,7 +162,8 @@ Public Class NewNextEditingControl
         ' Alt + C fills the cell with the minimum date allowed
         If e.Alt And e.KeyCode = Keys.C Then
             ' Stops the form from validating on focus changes, so the filled-in date is not
-            ' checked when focus leaves.
+            ' checked when focus leaves. Cell_LostFocus switches it back.
+            If AutoValidateBeforeAltC Is Nothing Then AutoValidateBeforeAltC = dataGridViewControl.FindForm.AutoValidate
             dataGridViewControl.FindForm.AutoValidate = [AutoValidate].Disable
             Dim dataGridViewColumn As DBNextDateCol = CType(dataGridViewControl.Columns(dataGridViewControl.CurrentCell.ColumnIndex), DBNextDateCol)
 
@@ -167,6 +172,10 @@ Public Class NewNextEditingControl
             Me.Text = dataGridViewColumn.zMinDate
 
         End If
+    End Sub
+
+    Private Sub Cell_LostFocus(sender As Object, e As EventArgs) Handles Me.LostFocus
+        If AutoValidateBeforeAltC IsNot Nothing Then dataGridViewControl.FindForm.AutoValidate = AutoValidateBeforeAltC.Value : AutoValidateBeforeAltC = Nothing
     End Sub
 
     Public ReadOnly Property RepositionEditingControlOnValueChange() As [Boolean] _
@@ -201,6 +210,8 @@ Public Class NewNextEditingControl
     ''' </summary>
     Private Sub Cell_Validating(ByVal sender As Object,
                                     ByVal e As DataGridViewCellValidatingEventArgs)
+        ' A cell left without being edited keeps its value; this control holds another edit's text.
+        If Not dataGridViewControl.IsCurrentCellInEditMode Then Return
         Try
             Dim dataGridViewColumn As DBNextDateCol = CType(dataGridViewControl.Columns(e.ColumnIndex), DBNextDateCol)
             Select Case (dataGridViewColumn.zValidationWith)

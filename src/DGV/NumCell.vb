@@ -37,7 +37,7 @@ Namespace DGV
             End If
             ' Val reads only the leading number, so blank or non-numeric values start editing as 0
             ' in the column's format.
-            ctl.Text = Format(Val(Me.Value & ""), Fmt)
+            ctl.Text = Val(Me.Value & "").ToString(Fmt, Globalization.CultureInfo.InvariantCulture)
         End Sub
 
         Public Overrides ReadOnly Property EditType() As Type
@@ -69,11 +69,11 @@ Namespace DGV
 
             ' Format rounds to DecimalPlace digits, and the limit checks then use the rounded
             ' value.
-            Value = Format(Val(Value & ""), Fmt)
+            Value = Val(Value & "").ToString(Fmt, Globalization.CultureInfo.InvariantCulture)
 
-            If Val(Value & "") > col.MaximumValue Then Value = Format(col.MaximumValue, Fmt)
+            If Val(Value & "") > col.MaximumValue Then Value = col.MaximumValue.ToString(Fmt, Globalization.CultureInfo.InvariantCulture)
             ' Clamping happens before zero suppression, so a value clamped to 0 is still blanked.
-            If Val(Value & "") < col.MinimumValue Then Value = Format(col.MinimumValue, Fmt)
+            If Val(Value & "") < col.MinimumValue Then Value = col.MinimumValue.ToString(Fmt, Globalization.CultureInfo.InvariantCulture)
             If col.SuppressZero = True And Val(Value & "") = 0 Then
                 Value = ""
             End If

@@ -139,7 +139,7 @@ Namespace DGV
             End Get
             Set(ByVal value As DataGridViewCell)
                 If value IsNot Nothing AndAlso _
-                  Not value.GetType().IsAssignableFrom(GetType(NumCell)) Then
+                  Not GetType(NumCell).IsAssignableFrom(value.GetType()) Then
                     Throw New InvalidCastException("Must be a NumCell")
                 End If
                 MyBase.CellTemplate = value

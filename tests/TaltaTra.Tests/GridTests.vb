@@ -50,6 +50,11 @@ Public Class GridTests
         Assert.Equal(1, g.Rows.Count)
         g.DefaultRows = 3
         Assert.Equal(3, g.Rows.Count)
+        ' Delete on the new-row placeholder leaves it in place.
+        g.zAutoRowAddition = False
+        g.CurrentCell = g(0, 0)
+        Press(g, Keys.Delete)
+        Assert.Equal(1, g.Rows.Count)
         g.FindForm().Close()
     End Sub
 
@@ -86,6 +91,19 @@ Public Class GridTests
             g.CurrentCell = g(1, 0)
             Assert.Equal(c.Value, g(0, 0).Value)
         Next
+        ' Under a culture with a decimal comma the fraction is kept.
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            g.CurrentCell = g(0, 0)
+            g(0, 0).Value = "1.5"
+            g.CurrentCell = g(1, 0)
+            g.CurrentCell = g(0, 0)
+            g.CurrentCell = g(1, 0)
+            Assert.Equal("1.50", g(0, 0).Value)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
         g.FindForm().Close()
     End Sub
 
@@ -134,6 +152,11 @@ Public Class GridTests
         Dim ctl As New NewNextEditingControl With {.EditingControlDataGridView = g, .Mask = dateCol.zMask}
         ctl.PrepareEditingControlForEdit(True)
         g.CurrentCell = g(0, 0)
+        ' The cell's cast of Mono's editor to its own fails, but the grid is left in edit mode.
+        Try
+            g.BeginEdit(False)
+        Catch ex As InvalidCastException
+        End Try
         ' Mono raises CellValidating only when its own editor closes, so the grid event is raised here.
         Dim validate = Function(text As String) As Boolean
                            ctl.Text = text
@@ -147,7 +170,21 @@ Public Class GridTests
         Assert.True(refused)
         Assert.Contains("Date must be within", Assert.Single(shown))
         Assert.False(validate("15-12-2026"))
-        g.FindForm().Close()
+        ' Alt+C fills the minimum date with validation off until focus has left.
+        Dim f As Form = g.FindForm()
+        Dim before As AutoValidate = f.AutoValidate
+        Press(ctl, Keys.C Or Keys.Alt)
+        Assert.Equal("01-04-1953", ctl.Text)
+        Assert.Equal(AutoValidate.Disable, f.AutoValidate)
+        Invoke(ctl, "OnLostFocus", EventArgs.Empty)
+        Assert.Equal(before, f.AutoValidate)
+        ' A cell left without an edit is not checked against the text of an earlier edit.
+        g.EndEdit()
+        Assert.False(validate("01-01-1900"))
+        ' A column with no format set shows dates that fit its mask.
+        Dim plain As New DBNextDateCol
+        Assert.True(New MaskedTextBox With {.Mask = plain.zMask, .Text = Format(New Date(2026, 12, 15), plain.zSayFormat)}.MaskCompleted)
+        f.Close()
     End Sub
 
     <Fact>
@@ -164,6 +201,16 @@ Public Class GridTests
         CType(g.EditingControl, ComboBox).SelectedIndex = 1
         g.CurrentCell = g(1, 0)
         Assert.Equal(9, CInt(g(0, 0).Tag))
+        Assert.Equal("South", col(0, "BranchName"))
+        ' A combo cell passed through without its editor records no choice.
+        g.CurrentCell = g(0, 1)
+        g.CurrentCell = g(1, 1)
+        Assert.Null(g(0, 1).Tag)
+        Assert.Equal("", col(1, "BranchName"))
+        ' The refresh button reloads the list; each row keeps the record it chose.
+        DatabaseTests.Setup(d, "Insert Into GridBranch Values (8, 'Middle')")
+        Invoke(col, "Button_Click", Nothing, EventArgs.Empty)
+        Assert.Equal({"North", "Middle", "South"}, col.Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray())
         Assert.Equal("South", col(0, "BranchName"))
         g.FindForm().Close()
     End Sub
@@ -203,6 +250,38 @@ Public Class GridTests
         Assert.Equal(1, listed)
         Assert.Equal("A1", g(0, 1).Tag)
         Assert.Equal("Alpha", col.GetValue("Name"))
+        g.FindForm().Close()
+    End Sub
+    <Fact>
+    Public Sub DBColumnMultyKeyMasterKeyLooksUpTheMasterText()
+        Dim d As TaltaTra.DatabaseObjects.DAL = DatabaseTests.NewDal()
+        DatabaseTests.Setup(d, "Create Table GridMaster (Code VarChar(10) Primary Key, Name VarChar(20))", "Insert Into GridMaster Values ('M1', 'Metal')")
+        Dim col As New DBColumnMultyKey With {.DAL = d, .CallMasterForm = True}
+        Dim g As DGVWithEnter = NewGrid(col, New TextCol)
+        Dim master As New TestMaster
+        col.AddValidation("Select Code, Name From GridMaster Where 1 = 1", "Code", {"Code", "Name"}, {"Code", "Name"}, {60, 120}, Keys.F1, pMasterForm:=master, Initiate:=True)
+        g.CurrentCell = g(0, 0)
+        ' The cell's cast of Mono's editor to its own fails, but the grid is left in edit mode.
+        Try
+            g.BeginEdit(False)
+        Catch ex As InvalidCastException
+        End Try
+        g.EditingControl.Text = "M"
+        ' F3 opens the master form; the text it returns is looked up, not the text typed before.
+        For Each returned As String In {"M1", "ZZ"}
+            Dim shown As List(Of String) = CloseDialogs(Sub() Press(g, Keys.F3), Function(f)
+                                                                                   master.OutPutText = returned
+                                                                                   Return DialogResult.OK
+                                                                               End Function)
+            Assert.Single(shown)
+            Assert.Equal(returned, g(0, 0).Value)
+            Assert.Equal(If(returned = "M1", "Metal", ""), col.GetValue("Name"))
+            Assert.Equal(If(returned = "M1", "M1", ""), g(0, 0).Tag)
+        Next
+        ' Set up with several keys and no master forms, F3 calls none while CallMasterForm is off.
+        col.CallMasterForm = False
+        col.AddValidations("Select Code, Name From GridMaster Where 1 = 1", "Code", {"Code", "Name"}, {"Code", "Name"}, {60, 120}, Keys.F1, Initiate:=True)
+        Assert.Empty(CloseDialogs(Sub() Press(g, Keys.F3)))
         g.FindForm().Close()
     End Sub
 End Class
