@@ -289,7 +289,7 @@ Public Class MasterBaseFrom
             If Not ShowHelp() Then BackToNormalMode()
         ElseIf Mode = "RecordCancel" Then
             If ShowHelp() Then
-                If Msg(MsgType.RecordCancelConfirmation) = DialogResult.Yes Then
+                If Msg(MsgType.RecordCancelConfirmation) <> DialogResult.No Then
                     If RecordCancel() Then Msg(MsgType.RecordCanceled)
                 End If
                 ButtonClicked()
@@ -307,7 +307,7 @@ Public Class MasterBaseFrom
             End If
         ElseIf Mode = "Delete" Then
             If ShowHelp() Then
-                If Msg(MsgType.DeleteConfirmation) = DialogResult.Yes Then DeleteData()
+                If Msg(MsgType.DeleteConfirmation) <> DialogResult.No Then DeleteData()
                 ' A zoomed screen closes after a delete, through the Quit path.
                 If Zoom = True Then
                     Button_Click(ButtonCancel, New System.EventArgs)
@@ -423,9 +423,9 @@ Public Class MasterBaseFrom
         Return True
     End Function
     ''' <summary>
-    ''' With ConfirmMsg off, or in browse mode, no dialog appears and OK is returned. A check for No
-    ''' then passes, but a check for Yes fails, so delete, record cancel and the print prompt after
-    ''' save do not run.
+    ''' With ConfirmMsg off, or in browse mode, no dialog appears and OK is returned. Quit, delete
+    ''' and record cancel, which check for No, then go ahead; the print prompt after save, which
+    ''' checks for Yes, does not print.
     ''' </summary>
     Public Overridable Function Msg(ByVal MsgID As MsgType, Optional ByVal ParamColl As Collection = Nothing) As DialogResult
         If ConfirmMsg And Mode <> "" Then

@@ -252,14 +252,14 @@ Public Class MasterBaseFrom2
             End If
         ElseIf Mode = "Delete" Then
             If ShowHelp() Then
-                If Me.Msg(MasterBaseFrom2.MsgType.DeleteConfirmation) = Windows.Forms.DialogResult.Yes Then DeleteData()
+                If Me.Msg(MasterBaseFrom2.MsgType.DeleteConfirmation) <> Windows.Forms.DialogResult.No Then DeleteData()
                 ButtonClicked()
             Else
                 BackToNormalMode()
             End If
         ElseIf Mode = "RecordCancel" Then
             If ShowHelp() Then
-                If Me.Msg(MasterBaseFrom2.MsgType.RecordCancelConfirmation) = Windows.Forms.DialogResult.Yes Then
+                If Me.Msg(MasterBaseFrom2.MsgType.RecordCancelConfirmation) <> Windows.Forms.DialogResult.No Then
                     If RecordCancel() Then Me.Msg(MasterBaseFrom2.MsgType.RecordCanceled)
                 End If
                 ButtonClicked()

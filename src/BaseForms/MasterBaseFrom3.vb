@@ -289,7 +289,7 @@ Public Class MasterBaseFrom3
             End If
         ElseIf Mode = "RecordCancel" Then
             If ShowHelp() Then
-                If Msg(MsgType.RecordCancelConfirmation) = Windows.Forms.DialogResult.Yes Then
+                If Msg(MsgType.RecordCancelConfirmation) <> Windows.Forms.DialogResult.No Then
                     If RecordCancel() Then
                         Msg(MsgType.RecordCanceled)
                     End If
@@ -310,7 +310,7 @@ Public Class MasterBaseFrom3
             ' ShowHelp or any deletion.
             If xUseByPassMethod = False Then
                 If ShowHelp() Then
-                    If Msg(MsgType.DeleteConfirmation) = Windows.Forms.DialogResult.Yes Then
+                    If Msg(MsgType.DeleteConfirmation) <> Windows.Forms.DialogResult.No Then
                         DeleteData()
 
                     End If

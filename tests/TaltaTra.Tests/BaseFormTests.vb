@@ -42,11 +42,19 @@ Public Class BaseFormTests
         Assert.Equal("", f.Mode)
         Assert.Equal({"DoSave Add", "DoSave Add", "ShowHelp Edit", "DoSave Edit", "ShowHelp Edit", "ShowHelp Delete", "DeleteData", "ShowHelp Delete",
                       "ShowHelp Print", "Print", "ShowHelp Print", "ShowHelp RecordCancel", "RecordCancel", "ShowHelp RecordCancel"}, f.Calls.ToArray())
+        ' With confirmations off, delete and record cancel go ahead without asking.
+        f.ConfirmationMsg = False
+        f.Calls.Clear()
+        For Each button As String In {"ButtonDelete", "ButtonRecordCancel"}
+            f.HelpResults.Enqueue(True)
+            Assert.Empty(Click(f, button))
+        Next
+        Assert.Equal({"ShowHelp Delete", "DeleteData", "ShowHelp Delete", "ShowHelp RecordCancel", "RecordCancel", "ShowHelp RecordCancel"}, f.Calls.ToArray())
         f.Close()
     End Sub
 
     <Fact>
-    Public Sub MasterBaseFrom2ReturnsToBrowseModeAndPrints()
+    Public Sub MasterBaseFrom2ReturnsToBrowseModePrintsAndDeletes()
         Dim f As New TestMaster2 With {.FormText = "Item"}
         Dim name As WaterTextBox = AddMustField(f)
         f.HelpResults.Enqueue(True)
@@ -63,6 +71,15 @@ Public Class BaseFormTests
         f.HelpResults.Enqueue(True)
         Click(f, "ButtonPrint")
         Assert.Equal({"ShowHelp Edit", "DoSave Edit", "ShowHelp Edit", "ShowHelp Print", "Print", "ShowHelp Print"}, f.Calls.ToArray())
+        ' With confirmations off, delete and record cancel go ahead without asking.
+        f.ConfirmationMsg = False
+        f.Calls.Clear()
+        For Each button As String In {"ButtonDelete", "ButtonRecordCancel"}
+            f.HelpResults.Enqueue(True)
+            Click(f, button)
+            Invoke(f, "BaseRB1_Click", GetField(f, "BaseRB3"), EventArgs.Empty)
+        Next
+        Assert.Equal({"ShowHelp Delete", "DeleteData", "ShowHelp Delete", "ShowHelp RecordCancel", "RecordCancel", "ShowHelp RecordCancel"}, f.Calls.ToArray())
         f.Close()
     End Sub
 
@@ -77,7 +94,11 @@ Public Class BaseFormTests
         f.HelpResults.Enqueue(True)
         Click(f, "ButtonDelete")
         Assert.Equal("", f.Mode)
-        Assert.Equal({"DoSave Add", "ShowHelp Delete", "DeleteData", "ShowHelp Delete"}, f.Calls.ToArray())
+        ' With confirmations off, delete goes ahead without asking.
+        f.ConfirmationMsg = False
+        f.HelpResults.Enqueue(True)
+        Click(f, "ButtonDelete")
+        Assert.Equal({"DoSave Add", "ShowHelp Delete", "DeleteData", "ShowHelp Delete", "ShowHelp Delete", "DeleteData", "ShowHelp Delete"}, f.Calls.ToArray())
         f.Close()
     End Sub
 

@@ -33,6 +33,14 @@ Public Class TestMaster2
     Inherits MasterBaseFrom2
     Public Calls As New List(Of String)
     Public HelpResults As New Queue(Of Boolean)
+    Public Overrides Function DeleteData(Optional ByVal ParamColl As Collection = Nothing) As Boolean
+        Calls.Add("DeleteData")
+        Return True
+    End Function
+    Public Overrides Function RecordCancel(Optional ByVal ParamColl As Collection = Nothing) As Boolean
+        Calls.Add("RecordCancel")
+        Return True
+    End Function
     Public Overrides Function DoSave(Optional ByVal ParamColl As Collection = Nothing) As Boolean
         Calls.Add("DoSave " & Mode)
         Return FormValidation()
