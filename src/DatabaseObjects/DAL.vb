@@ -134,7 +134,8 @@ Public Class DAL
                             End If
                         Next
                     End If
-                    NeedToRollBack.Commit()
+                    ' A caller's transaction is committed, disposed and closed by the caller.
+                    If Tr Is Nothing Then NeedToRollBack.Commit()
                     Record_Manipulation = True
                 Catch SQLEx As SqlException
                     NeedToRollBack.Rollback()
@@ -143,12 +144,12 @@ Public Class DAL
                 End Try
             Finally
                 cmd.Dispose()
-                NeedToRollBack.Dispose()
+                If Tr Is Nothing Then NeedToRollBack.Dispose()
                 pQueryCollection.Clear()
             End Try
         Else : Return False
         End If
-        Close()
+        If Tr Is Nothing Then Close()
         Return Record_Manipulation
     End Function
 
@@ -172,6 +173,9 @@ Public Class DAL
             End If
             If Tr Is Nothing Then Close()
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
+            If rdr IsNot Nothing Then rdr.Close()
+            If Tr Is Nothing Then Close()
         End Try
         Return strResult
     End Function
@@ -274,10 +278,12 @@ Public Class DAL
                     MsgBox(ex.Message)
                     sSuccess = False
                 End Try
+            Else
+                sSuccess = False
             End If
             If Tr Is Nothing Then Close()
         Catch ex As Exception
-
+            sSuccess = False
         End Try
 
         Return sSuccess

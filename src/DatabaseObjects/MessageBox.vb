@@ -57,8 +57,8 @@ Public Class MessageBox
     Const formWidth As Short = 400
     Dim components As System.ComponentModel.IContainer
     ''' <summary>
-    ''' btnCounter starts at 0 (Ok), so closing the form without clicking a button returns Ok. It is
-    ''' not reset between calls on the same instance.
+    ''' Message sets btnCounter to 0 (Ok) before each form is shown, so closing the form without
+    ''' clicking a button returns Ok.
     ''' </summary>
     Dim btnCounter, btnFocus As Short
 
@@ -74,7 +74,7 @@ Public Class MessageBox
                 components.Dispose()
             End If
         Finally
-            Dispose(disposing)
+            If disposing AndAlso frm IsNot Nothing Then frm.Dispose()
         End Try
     End Sub
 
@@ -483,6 +483,7 @@ Public Class MessageBox
         ' ShowDialog raises an error on a form that is already visible, so the form is hidden
         ' first.
         frm.Hide()
+        btnCounter = 0
         frm.ShowDialog()
 
         ' The Short in btnCounter is converted to the DialogResult enum by value.

@@ -13,7 +13,8 @@ Public Class Num2Word
     Dim xPs As String
 
     Public Sub New(ByVal Amount As Double, Optional ByVal RS As String = "Rupees", Optional ByVal Ps As String = "Paisa")
-        xAmount = Amount
+        ' Rounded to paisa first, so a fraction that rounds up to 100 carries into the rupees.
+        xAmount = Round(Amount, 2)
         xRS = RS
         xPs = Ps
 

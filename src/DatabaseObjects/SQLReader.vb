@@ -44,8 +44,8 @@ Namespace DatabaseObjects
         Next
     End Sub
     Public Function Read() As Boolean
-        ' On the last row, Read returns False and the position stays there.
-        If XRecordIndex = Dt.Rows.Count - 1 Then Return False
+        ' On the last row, or with no rows, Read returns False and the position stays there.
+        If XRecordIndex >= Dt.Rows.Count - 1 Then Return False
         XRecordIndex += 1
         Return True
     End Function

@@ -70,6 +70,7 @@ Public Class DatabaseTests
         Dim cnn As SqlConnection = d.GetConnection()
         empty.Load("Select * From DalReader Where Id = 9", cnn)
         Assert.False(empty.HasRows)
+        Assert.False(empty.Read())
     End Sub
 
     <Fact>
@@ -100,10 +101,20 @@ Public Class DatabaseTests
         Dim tr As SqlTransaction = d.CreateTrans()
         Assert.True(d.Record_Manipulation_Without_Transaction(Batch("", "Insert Into DalTrans Values (1)", ""), tr))
         Assert.Equal("1", d.GetValue("Select Count(*) From DalTrans", tr))
+        ' Record_Manipulation leaves the caller's transaction for the caller to end.
+        Assert.True(d.Record_Manipulation(Batch("Insert Into DalTrans Values (2)"), tr))
         tr.Rollback()
         Assert.Equal("0", d.GetValue("Select Count(*) From DalTrans"))
         Dim shown As List(Of String) = CloseDialogs(Sub() Assert.False(d.ExecuteQuery("Insert Into NoSuchTable Values (1)")))
         Assert.Contains("no such table", Assert.Single(shown))
+        shown = CloseDialogs(Sub() Assert.Equal("", d.GetValue("Select Id From NoSuchTable")))
+        Assert.Contains("no such table", Assert.Single(shown))
+        ' A server that cannot be reached is a failure, not a success.
+        Dim offline As New DAL With {.Server = "127.0.0.1,1", .TimeOut = 3}
+        CloseDialogs(Sub()
+                         offline.CreateConnectionString()
+                         Assert.False(offline.ExecuteQuery("Insert Into DalTrans Values (3)"))
+                     End Sub)
     End Sub
 End Class
 

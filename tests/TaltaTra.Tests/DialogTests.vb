@@ -21,6 +21,19 @@ Public Class DialogTests
             Assert.Equal(expected(i), result)
             i += 1
         Next
+        ' Closed by its close box, a later message on the same box answers Ok; disposing it closes its form.
+        Dim box As New MessageBox
+        Dim answers As New List(Of MessageBox.DialogResult)
+        For Each button As String In {"btnCancel", Nothing}
+            CloseDialogs(Sub() answers.Add(box.Message("Save?", "Ledger changed", Color.Blue, ButtonCounter:=MessageBox.MessageButton.OkCancel)),
+                         Function(f)
+                             If button Is Nothing Then f.Close() Else Find(Of Button)(f, button).PerformClick()
+                             Return DialogResult.None
+                         End Function)
+        Next
+        Assert.Equal({MessageBox.DialogResult.Cancel, MessageBox.DialogResult.Ok}, answers.ToArray())
+        Invoke(box, "Dispose", True)
+        Assert.True(box.frm.IsDisposed)
     End Sub
 
     <Fact>

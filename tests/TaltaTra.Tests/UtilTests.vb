@@ -15,6 +15,7 @@ Public Class UtilTests
         Assert.Equal("Rupees Twenty Five Lakh only", Words(2500000))
         Assert.Equal("Rupees One Crore Twenty Three Lakh Forty Five Thousand Six Hundred Seventy Eight only", Words(12345678))
         Assert.Equal("Rupees One Thousand Two Hundred Thirty Four And Fifty Paisa only", Words(1234.5))
+        Assert.Equal("Rupees Thirteen only", Words(12.996))
     End Sub
 
     <Fact>
