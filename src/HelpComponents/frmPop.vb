@@ -269,6 +269,8 @@ Public Class frmPop
         Catch
             X = CurrentColX
         End Try
+        ' Quotes and the pattern characters of LIKE in the text are matched as themselves.
+        Dim Typed As String = Replace(Replace(Replace(Replace(txtSearch.Text, "[", "[[]"), "*", "[*]"), "%", "[%]"), "'", "''")
         ' Empty text or "*" clears the filter.
         If txtSearch.Text = "" Or txtSearch.Text = "*" Then
             DataViewX.RowFilter = Nothing
@@ -284,9 +286,9 @@ Public Class frmPop
                             ' text "ab" and GlobalSrch "%", the filter is
                             ' Convert(Code,'System.String') LIKE '%ab%' OR
                             ' Convert(Name,'System.String') LIKE '%ab%'.
-                            Clause = "Convert(" & DsplFlds(i) & ",'System.String') LIKE '" & GlobalSrch & txtSearch.Text & "%'"
+                            Clause = "Convert(" & DsplFlds(i) & ",'System.String') LIKE '" & GlobalSrch & Typed & "%'"
                         Else
-                            Clause = Clause & " OR Convert(" & DsplFlds(i) & ",'System.String') LIKE '" & GlobalSrch & txtSearch.Text & "%'"
+                            Clause = Clause & " OR Convert(" & DsplFlds(i) & ",'System.String') LIKE '" & GlobalSrch & Typed & "%'"
                         End If
                     End If
                 Next
@@ -296,15 +298,16 @@ Public Class frmPop
                 Try
                     For i = 0 To LabelX.GetUpperBound(0)
                         ' LabelX and DsplFlds are parallel arrays, so a header matched in LabelX
-                        ' gives the field name at the same index.
-                        If LabelX(i) = DataGridX.Columns(X).HeaderText Then
+                        ' gives the field name at the same index. The field chosen in the combo
+                        ' wins over the grid's current column.
+                        If LabelX(i) = If(cboFields.Text <> "", cboFields.Text, DataGridX.Columns(X).HeaderText) Then
                             cboFields.Tag = DsplFlds(i)
                             Exit For
                         End If
                     Next
                     j = X
                     CurrentColX = j
-                    DataViewX.RowFilter = "Convert(" & cboFields.Tag & ",'System.String')" & " LIKE '" & GlobalSrch & txtSearch.Text & "%'"
+                    DataViewX.RowFilter = "Convert(" & cboFields.Tag & ",'System.String')" & " LIKE '" & GlobalSrch & Typed & "%'"
                 Catch
                     DataViewX.RowFilter = Nothing
                 End Try
@@ -403,7 +406,8 @@ Public Class frmPop
                         SearchTextFocus()
                     ElseIf DataGridSearch.Visible Then
                         DataGridSearch.Focus()
-                        SendKeys.Send(Chr(e.KeyCode))
+                        ' Keypad digits are sent as the digits, as above.
+                        SendKeys.Send(Chr(IIf(e.KeyCode >= Keys.NumPad0 And e.KeyCode <= Keys.NumPad9, e.KeyCode - Asc("0"), e.KeyCode)))
                     End If
             End Select
         Catch ex As Exception
@@ -413,6 +417,7 @@ Public Class frmPop
     Private Sub DataGridSearch_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGridSearch.KeyDown
         If e.KeyCode = Keys.Enter Then
             B = IIf(DataGridX.Rows.Count = 0, False, True)
+            ReturnDataRow()
             Me.Close()
         ElseIf e.KeyCode = Keys.Down Or e.KeyCode = Keys.Up Then
             DataGridX.Focus()
@@ -423,7 +428,8 @@ Public Class frmPop
             B = False
             Me.Close()
         ElseIf e.KeyCode >= Keys.A And e.KeyCode <= Keys.Z Then
-            MsgBox(e.KeyCode)
+            ' The letter goes into the cell, which starts its edit.
+            DataGridSearch.BeginEdit(True)
         ElseIf e.KeyCode = Keys.Delete Or e.KeyCode = Keys.Back Then
             DataGridSearch(DataGridSearch.CurrentCell.ColumnIndex, DataGridSearch.CurrentCell.RowIndex).Value = ""
             DataGridSearch.BeginEdit(True)

@@ -28,7 +28,7 @@ Public Class HelpTests
         Dim cnn As New SqlConnection(Dal.GetConnectionString())
         cnn.Open()
         Dim p As New PopClass
-        Dim headers As String = "", rowsAfterB As Integer, rowsAfterMiss As Integer
+        Dim headers As String = "", rowsAfterB As Integer, rowsAfterMiss As Integer, rowsByName As Integer
         Dim picked As Boolean
         CloseDialogs(Sub() picked = p.ShowPop("Ledgers", cnn, "Select Code, Name, City From HelpLedger Order By Code", "Code,Name", "Code,Name", "8,20", "Code"),
                      Function(f)
@@ -39,6 +39,10 @@ Public Class HelpTests
                          Search(f).Text = "BX"
                          Search(f).Text = "BXY"
                          rowsAfterMiss = g.Rows.Count
+                         ' The field chosen in the combo is the one searched.
+                         Find(Of ComboBox)(f, "cboFields").SelectedItem = "Name"
+                         Search(f).Text = "Gam"
+                         rowsByName = g.Rows.Count
                          Search(f).Text = "B"
                          Press(f, Keys.Enter)
                          Return DialogResult.None
@@ -46,6 +50,7 @@ Public Class HelpTests
         Assert.Equal("Code,Name", headers)
         Assert.Equal(1, rowsAfterB)
         Assert.Equal(0, rowsAfterMiss)
+        Assert.Equal(1, rowsByName)
         Assert.True(picked)
         Assert.Equal("Beta", p.GetValue("Name"))
         Assert.Equal("Goa", p.GetDRow()("City"))
@@ -63,11 +68,26 @@ Public Class HelpTests
                    End Function
         Assert.True(show(Function(f)
                              CType(GetField(f, "GlobalSearch"), ToolStripMenuItem).PerformClick()
+                             ' Pattern characters and quotes in the text are searched for as they are.
+                             Search(f).Text = "a*m'"
+                             Assert.Equal(0, Grid(f).Rows.Count)
                              Search(f).Text = "amm"
                              Invoke(Grid(f), "OnDoubleClick", EventArgs.Empty)
                              Return DialogResult.None
                          End Function))
         Assert.Equal("C3", p.GetValue("Code"))
+        ' In the multi-field search a letter starts the cell's edit, and Enter returns the current row.
+        Dim shown As New List(Of String)
+        Assert.True(show(Function(f)
+                             CType(GetField(f, "MultiFieldSearch"), ToolStripMenuItem).PerformClick()
+                             Dim cells As DataGridView = Find(Of DataGridView)(f, "DataGridSearch")
+                             cells.CurrentCell = cells(0, 0)
+                             shown = CloseDialogs(Sub() Press(cells, Keys.B))
+                             Press(cells, Keys.Enter)
+                             Return DialogResult.None
+                         End Function))
+        Assert.Empty(shown)
+        Assert.Equal("A1", p.GetValue("Code"))
         Assert.False(show(Function(f)
                               Press(f, Keys.Escape)
                               Return DialogResult.None
