@@ -10,7 +10,8 @@ Public Class Form1
         Dim temp As Bitmap = Nothing
         Using fs As New FileStream(path, FileMode.Open, FileAccess.Read)
             Using sourceImage As New Bitmap(fs)
-                temp = New Bitmap(sourceImage.Width, sourceImage.Height, sourceImage.PixelFormat)
+                ' Graphics cannot draw on an indexed (palette) bitmap, so such an image is copied to 32 bits.
+                temp = New Bitmap(sourceImage.Width, sourceImage.Height, If((sourceImage.PixelFormat And PixelFormat.Indexed) <> 0, PixelFormat.Format32bppArgb, sourceImage.PixelFormat))
                 Using g As Graphics = Graphics.FromImage(temp)
                     g.DrawImage(sourceImage, System.Drawing.Point.Empty)
                     g.Flush()
@@ -26,7 +27,11 @@ Public Class Form1
         ' Clears the image and selection before the new image is assigned.
         NextImageBox1.ImageBox.Image = Nothing
         NextImageBox1.ImageBox.SelectionRegion = New System.Drawing.RectangleF
-        NextImageBox1.ImageBox.Image = LoadImageFromFile("D:\jdoe\Projects\TaltaTra1.0051\TaltaTra\bin\Debug\3.bmp")
+        Try
+            NextImageBox1.ImageBox.Image = LoadImageFromFile("D:\jdoe\Projects\TaltaTra1.0051\TaltaTra\bin\Debug\3.bmp")
+        Catch ex As IOException
+            MsgBox(ex.Message)
+        End Try
         Dim dbMessageBox As New DatabaseObjects.MessageBox
         Dim type As String = "Edit"
         ' With type "Edit" the prompt reads "Edit Opening Balance (y/n)".

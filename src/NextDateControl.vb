@@ -10,8 +10,8 @@ Public Class NextDateControl
     Dim ProjectName As String = ""
     Dim btn As New Button
     Dim mCal As MonthCalendar
-    Dim sDate As Date = Convert.ToDateTime("01/04/1953")
-    Dim eDate As Date = Convert.ToDateTime("31/03/2098")
+    Dim sDate As Date = New Date(1953, 4, 1)
+    Dim eDate As Date = New Date(2098, 3, 31)
     Dim sTxt As String = ""
     Private mEmptyDate As Boolean = False
     Dim dDate As Date = Today.Date

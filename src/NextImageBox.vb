@@ -57,14 +57,20 @@ Public Class NextImageBox
         ' -1 and throws. The trailing "|" is dropped here.
         ofdImage.Filter = "All Files(*.*)|*.*|" & displayFilters.Substring(0, displayFilters.Length - 1)
         If ofdImage.ShowDialog = Windows.Forms.DialogResult.OK Then
+            ' A file that is not an image is refused before anything is reset.
+            Dim tempImage As Image = Nothing
+            Try
+                tempImage = Image.FromFile(ofdImage.FileName)
+            Catch ex As Exception
+                MsgBox(ex.Message)
+                Exit Sub
+            End Try
             ' The selection, zoom and scroll size are reset so the last image's view does not
             ' carry over.
             ImageBox.SelectionRegion = Nothing
             Me.ImageBox.Zoom = 100
             Me.ImageBox.AutoScrollMinSize = New Size(0, 0)
-            Dim tempImage As Image = Nothing
             FilePath = ofdImage.FileName
-            tempImage = Image.FromFile(FilePath)
             Me.ImageBox.Image = tempImage
             ImageBox.ImageLocation = FilePath
             tempImage = Nothing
@@ -73,9 +79,9 @@ Public Class NextImageBox
             ' "b.png".
             lblFileName.Text = Mid(FilePath, FilePath.LastIndexOf("\") + 2)
             FileName = Nothing
-            ' The name is cut at its first dot and the chosen extension is appended, so
+            ' The name is cut at its first dot, if any, and the chosen extension is appended, so
             ' "b.old.png" with ".jpg" becomes "b.jpg".
-            FileName = Mid(lblFileName.Text, 1, lblFileName.Text.IndexOf(".")) & cbxImgExtension.Text
+            FileName = Mid(lblFileName.Text, 1, (lblFileName.Text & ".").IndexOf(".")) & cbxImgExtension.Text
 
             ' Reset also clears Filter, which is why the filter is rebuilt on every open.
             ofdImage.Reset()
@@ -143,7 +149,7 @@ Public Class NextImageBox
             FileExtension = cbxImgExtension.Text
             If Val(lblFileName.Text.Length & "") > 0 Then
                 FileName = Nothing
-                FileName = Mid(lblFileName.Text, 1, lblFileName.Text.IndexOf(".")) & cbxImgExtension.Text
+                FileName = Mid(lblFileName.Text, 1, (lblFileName.Text & ".").IndexOf(".")) & cbxImgExtension.Text
             End If
         End If
     End Sub

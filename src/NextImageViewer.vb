@@ -40,10 +40,15 @@ DefaultValue(True)> _
             'intial Image
             Dim objImage As System.Drawing.Image = Nothing
 
+            'Know image details; a file that is not an image is refused
+            Try
+                objImage = Image.FromFile(ofdImage.FileName)
+            Catch ex As Exception
+                MsgBox(ex.Message)
+                Exit Sub
+            End Try
             'ImagePath
             FilePath = ofdImage.FileName
-            'Know image details
-            objImage = Image.FromFile(FilePath)
             'Set image
             ImageViewer.Image = objImage
             ' ImageLocation marks that an image is loaded. Remove acts only when it is set.
@@ -55,7 +60,7 @@ DefaultValue(True)> _
             FileName = Nothing
             ' Keeps the text before the first dot and appends the chosen extension. "a.png" with
             ' ".jpg" gives "a.jpg", and "a.b.png" also gives "a.jpg".
-            FileName = Mid(lblFileName.Text, 1, lblFileName.Text.IndexOf(".")) + cbxImgExtension.Text
+            FileName = Mid(lblFileName.Text, 1, (lblFileName.Text & ".").IndexOf(".")) + cbxImgExtension.Text
 
             ' Reset clears the filter, so it is rebuilt on every open.
             ofdImage.Reset()
@@ -141,7 +146,7 @@ DefaultValue(True)> _
             FileExtension = cbxImgExtension.Text
             If Val(lblFileName.Text.Length & "") > 0 Then
                 FileName = Nothing
-                FileName = Mid(lblFileName.Text, 1, lblFileName.Text.IndexOf(".")) + cbxImgExtension.Text
+                FileName = Mid(lblFileName.Text, 1, (lblFileName.Text & ".").IndexOf(".")) + cbxImgExtension.Text
             End If
         End If
     End Sub

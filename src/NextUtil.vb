@@ -205,7 +205,7 @@ Public Class NextUtil
         End If
         ' An amount that rounds to 0.00 yields an empty string.
         If (Len(strResult) > 0) Then
-            If j Then
+            If prefix <> "" Then
                 strResult = prefix + strResult + "only "
             Else
                 strResult = strResult + "only "
@@ -244,6 +244,7 @@ Public Class NextUtil
         Dim objCalculator As New OnLineCalculator2
 
         objCalculator.ShowDialog()
+        objCalculator.Dispose()
         If CalCommonModule.CancelCalculation = False Then
             Return CalCommonModule.CalculatorValue
         Else

@@ -70,8 +70,8 @@ Class OldDAL
                 For I As Integer = 1 To pQueryCollection.Count
                     If String.IsNullOrEmpty(pQueryCollection.Item(I)) = False Then
                         Cmd.CommandText = pQueryCollection.Item(I).ToString
+                        Cmd.ExecuteNonQuery()
                     End If
-                    Cmd.ExecuteNonQuery()
                 Next
             End If
             Trans.Commit()
@@ -124,14 +124,15 @@ Class OldDAL
         Try
             Cmd.CommandType = CommandType.StoredProcedure
             For Each obj As SqlParameter In pSPParameter
-                Cmd.Parameters.Add(pSPParameter.Item(0))
+                ' A parameter belongs to one collection, so each is added as a copy.
+                Cmd.Parameters.Add(CType(obj, ICloneable).Clone())
             Next
             If pSPCollection.Count <> 0 Then
                 For I As Integer = 1 To pSPCollection.Count
                     If String.IsNullOrEmpty(pSPCollection.Item(I)) = False Then
                         Cmd.CommandText = pSPCollection.Item(I).ToString
+                        Cmd.ExecuteNonQuery()
                     End If
-                    Cmd.ExecuteNonQuery()
                 Next
             End If
             Tr.Commit()
@@ -202,10 +203,10 @@ Class OldDAL
                 Case 547
                     Pos1 = Pos2
                     Pos1 = Pos2
-                    ' Text that starts with DELETE is treated as a delete conflict and shows the
-                    ' part after the underscore. Otherwise it shows the part before the
+                    ' Text that starts with "The DELETE" is treated as a delete conflict and shows
+                    ' the part after the underscore. Otherwise it shows the part before the
                     ' underscore.
-                    If UCase(Mid(Trim(ErrStr), 1, 6)) = "DELETE" Then
+                    If UCase(Mid(Trim(ErrStr), 1, 10)) = "THE DELETE" Then
                         MessageBox.Show(FieldName(RS, "P") & " can not be deleted, already In Use . . .", _
                         "Resturant Solution ( Rollback . . . )", MessageBoxButtons.OK, _
                         MessageBoxIcon.None, MessageBoxDefaultButton.Button1)

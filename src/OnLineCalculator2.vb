@@ -54,17 +54,17 @@ Public Class OnLineCalculator2
                 End If
 
             Case ButtonPlusMinus.Name
-                Me.Display.Text = -1 * Val(Me.Display.Text)
+                Me.Display.Text = (-1 * Val(Me.Display.Text)).ToString(Globalization.CultureInfo.InvariantCulture)
 
             Case ButtonSqrt.Name
-                Me.Display.Text = Math.Sqrt(Val(Me.Display.Text))
+                Me.Display.Text = Math.Sqrt(Val(Me.Display.Text)).ToString(Globalization.CultureInfo.InvariantCulture)
 
             Case ButtonOneByX.Name
-                Me.Display.Text = IIf(Val(Me.Display.Text) = 0, "Can Not Devide By Zero . . .", 1 / Val(Me.Display.Text))
+                Me.Display.Text = IIf(Val(Me.Display.Text) = 0, "Can Not Devide By Zero . . .", (1 / Val(Me.Display.Text)).ToString(Globalization.CultureInfo.InvariantCulture))
 
             Case ButtonPercentage.Name
                 ' For example, 50 becomes 0.5.
-                Me.Display.Text = Val(Me.Display.Text) / 100
+                Me.Display.Text = (Val(Me.Display.Text) / 100).ToString(Globalization.CultureInfo.InvariantCulture)
 
             Case ButtonBack.Name
                 ' Removing the last character leaves an empty string, which is shown as "0".
@@ -86,13 +86,13 @@ Public Class OnLineCalculator2
                 ' to right with no precedence. For example, 2 + 3 * 4 = gives 5 on "*", then 20.
                 Select Case UserOperator
                     Case "+"c
-                        Me.Display.Text = Val(MemoryValue + Val(Me.Display.Text))
+                        Me.Display.Text = Val(MemoryValue + Val(Me.Display.Text)).ToString(Globalization.CultureInfo.InvariantCulture)
                     Case "-"c
-                        Me.Display.Text = Val(MemoryValue - Val(Me.Display.Text))
+                        Me.Display.Text = Val(MemoryValue - Val(Me.Display.Text)).ToString(Globalization.CultureInfo.InvariantCulture)
                     Case "*"c
-                        Me.Display.Text = Val(MemoryValue * Val(Me.Display.Text))
+                        Me.Display.Text = Val(MemoryValue * Val(Me.Display.Text)).ToString(Globalization.CultureInfo.InvariantCulture)
                     Case "/"c
-                        Me.Display.Text = IIf(Val(Me.Display.Text) = 0, "Can Not Devide By Zero . . .", Val(MemoryValue / Val(Me.Display.Text)))
+                        Me.Display.Text = IIf(Val(Me.Display.Text) = 0, "Can Not Devide By Zero . . .", Val(MemoryValue / Val(Me.Display.Text)).ToString(Globalization.CultureInfo.InvariantCulture))
                 End Select
 
                 ' When the error message is on display, Val reads it as 0, so the memory becomes
@@ -108,13 +108,13 @@ Public Class OnLineCalculator2
             Case ButtonEquals.Name
                 Select Case UserOperator
                     Case "+"c
-                        Me.Display.Text = Val(MemoryValue + Val(Me.Display.Text))
+                        Me.Display.Text = Val(MemoryValue + Val(Me.Display.Text)).ToString(Globalization.CultureInfo.InvariantCulture)
                     Case "-"c
-                        Me.Display.Text = Val(MemoryValue - Val(Me.Display.Text))
+                        Me.Display.Text = Val(MemoryValue - Val(Me.Display.Text)).ToString(Globalization.CultureInfo.InvariantCulture)
                     Case "*"c
-                        Me.Display.Text = Val(MemoryValue * Val(Me.Display.Text))
+                        Me.Display.Text = Val(MemoryValue * Val(Me.Display.Text)).ToString(Globalization.CultureInfo.InvariantCulture)
                     Case "/"c
-                        Me.Display.Text = IIf(Val(Me.Display.Text) = 0, "Can Not Devide By Zero . . .", Val(MemoryValue / Val(Me.Display.Text)))
+                        Me.Display.Text = IIf(Val(Me.Display.Text) = 0, "Can Not Devide By Zero . . .", Val(MemoryValue / Val(Me.Display.Text)).ToString(Globalization.CultureInfo.InvariantCulture))
                 End Select
 
                 ' After "=", the memory is 0 and the operator is "+". The next operator press

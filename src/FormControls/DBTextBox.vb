@@ -102,8 +102,8 @@ Friend Class DBTextBox
         Qry = Query
         ThisFld = ThisField
         CnnX = Cnn
-        ' The trailing comma lets the loop store the last item. Items are not trimmed, so "ID,
-        ' Code" stores " Code".
+        ' The trailing comma lets the loop store the last item. Items are trimmed, so "ID, Code"
+        ' stores "Code".
         DFList = DFList + ","
         FLList = FLList + ","
         FSList = FSList + ","
@@ -119,7 +119,7 @@ Friend Class DBTextBox
             If Mid(DFList, I, 1) <> "," Then
                 Temp = Temp + Mid(DFList, I, 1)
             Else
-                DFX(K) = Temp
+                DFX(K) = Trim(Temp)
                 Temp = ""
                 K = K + 1
             End If
@@ -130,7 +130,7 @@ Friend Class DBTextBox
             If Mid(FLList, I, 1) <> "," Then
                 Temp = Temp + Mid(FLList, I, 1)
             Else
-                FLX(K) = Temp
+                FLX(K) = Trim(Temp)
                 Temp = ""
                 K = K + 1
             End If

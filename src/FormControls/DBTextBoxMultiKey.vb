@@ -371,7 +371,7 @@ Public Class DBTextBoxMultiKey
                     If TXT.Table.Rows(I)("Select") = True Then
                         If TXT.Table.Rows(I)(1) = 0 Then
                             MultySelectedIDs = ""
-                            Return
+                            Exit For
                         Else
                             If MultySelectCol2X <> "" Then
                                 MultySelectedIDs = MultySelectedIDs & "'" & TXT.Table.Rows(I)(2) & "', "

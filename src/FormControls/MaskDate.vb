@@ -12,12 +12,8 @@ Public Class MaskDate
     Dim zSayFormat As String = "dd/MMM/yyyy"
     Dim ProjectName As String = ""
     Dim mCal As MonthCalendar    'declare mcal
-    ''' <summary>
-    ''' Parsed with the current culture when the control is constructed, so these strings are read
-    ''' day-first only under a day-first culture.
-    ''' </summary>
-    Dim sDate As DateTime = Convert.ToDateTime("01/04/1970")       'set lowerlimit date is 01/04/1970
-    Dim eDate As DateTime = Convert.ToDateTime("31/03/2069")       'end extreme date is 31/03/2069
+    Dim sDate As DateTime = New DateTime(1970, 4, 1)       'set lowerlimit date is 01/04/1970
+    Dim eDate As DateTime = New DateTime(2069, 3, 31)       'end extreme date is 31/03/2069
     Dim sTxt As String = ""                'start date text
     Dim mEmptyDate As Boolean = False      'false - datetime control has value
     Dim dDate As DateTime = Today.Date
@@ -427,11 +423,13 @@ Public Class MaskDate
         ' In a MaskedTextBox mask, '/' stands for the date separator and '.' for the decimal
         ' separator of the control's culture, while '-' is a literal. The Slash and Dot layouts
         ' therefore show whatever those culture separators are.
+        ' The date is read before the new mask can cut its year.
+        Dim OldText As String = Text.Trim()
         Mask = txtMask
         ' Empty or partial text fails to parse and is left as it is.
         Try
             'reset the display format in the control
-            Text = Format(Convert.ToDateTime(Text.Trim()), zSayFormat)
+            Text = Format(Convert.ToDateTime(OldText), zSayFormat)
         Catch
         End Try
     End Sub
@@ -801,9 +799,8 @@ Public Class MaskDate
             myCalender.Visible = False
             myCalender.IsAccessible = False
             myButton.IsAccessible = False
+            Focus()
         End If
-
-        Focus()
     End Sub
 
     Private Sub MyCalender_DateChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DateRangeEventArgs) Handles myCalender.DateChanged

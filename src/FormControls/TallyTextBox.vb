@@ -138,10 +138,14 @@ Namespace FormControls
             ' keeps the list open; DG_Leave clears OnGrid and runs this again.
             If (Typing = True) Or (OnGrid = True) Then Exit Sub
             CmPos = CM.Position
-            ' With empty text, Tag and DRowColl keep their previous values.
-            If Text <> "" Then
+            ' With empty text, or no row listed, Tag and DRowColl keep their previous values.
+            If Text <> "" AndAlso CmPos >= 0 Then
                 Tag = BindDG.Item(0, CmPos).Value & ""
+                ' Typing stays on while the text is set, so the row it matches first does not
+                ' replace the chosen one.
+                Typing = True
                 Text = BindDG.Item(1, CmPos).Value & ""
+                Typing = False
                 DRowColl.Clear()
                 For I = 0 To BindDG.Columns.Count - 1
                     DRowColl.Add(BindDG.Item(I, CmPos).Value & "", BindDG.Columns.Item(I).Name)

@@ -242,6 +242,8 @@ Namespace FormControls
                     End While
                 End If
             End If
+            ' A Shift press skips the casing of this edit only.
+            IsShiftKeyPressed = False
         End Sub
 
         Public Overrides Property Text() As String
@@ -344,7 +346,7 @@ Namespace FormControls
             If Not WaterTextNeeded Then
                 Me.ForeColor = NormalForeColor
                 WTextIsShowing = False
-            Else
+            ElseIf MyBase.Text = "" Then
                 ShowWaterText()
             End If
         End Sub

@@ -31,6 +31,8 @@ Public Class XCombo
         If Cbo.Items.Count > 0 Then
             Cbo.SelectedIndex = 0
             Tag = XTable.Rows(0)(0)
+        Else
+            Tag = Nothing
         End If
         ' Reapplied so the button and the sizes are laid out again after each fill.
         RefreshButton = VARrefreshbutton
@@ -63,6 +65,7 @@ Public Class XCombo
 
     Private Sub ButtonX_Click(sender As Object, e As EventArgs) Handles ButtonX.Click
         Dim OldText As String
+        If DalX Is Nothing Then Exit Sub
         OldText = Cbo.Text
         FillCombo(Qry, DalX)
         ' The refill selects the first row; setting the old text selects the same entry again if

@@ -45,6 +45,18 @@ Public Class DialogTests
                                                            Return DialogResult.None
                                                        End Function)
         Assert.Equal(15.0, value)
+        ' Under a culture with a decimal comma a fraction carries into the next operation.
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            CloseDialogs(Sub() value = u.ShowCalculator(), Function(calc)
+                                                               Press(calc, Keys.D1, Keys.Divide, Keys.D4, Keys.Add, Keys.D1, Keys.Enter, Keys.Enter)
+                                                               Return DialogResult.None
+                                                           End Function)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Equal(1.25, value)
         CloseDialogs(Sub() value = u.ShowCalculator(), Function(calc)
                                                            Press(calc, Keys.D9, Keys.Escape)
                                                            Return DialogResult.None

@@ -24,12 +24,22 @@ Public Class EntryTests
         Assert.Equal("Hello World", box.Text)
         Assert.Equal(box.NormalBackColor, box.BackColor)
         Assert.Equal(box.NormalForeColor, box.ForeColor)
+        ' A Shift press skips the casing of that edit only.
+        Invoke(box, "OnEnter", EventArgs.Empty)
+        Press(box, Keys.ShiftKey)
+        box.Text = "aB cD"
+        Invoke(box, "OnLeave", EventArgs.Empty)
+        Assert.Equal("aB cD", box.Text)
         box.CharacterCasing = WaterTextBox.CCase.Sentence
         Invoke(box, "OnEnter", EventArgs.Empty)
         box.Text = "one. two. three"
         Invoke(box, "OnLeave", EventArgs.Empty)
         Assert.Equal("one. Two. Three", box.Text)
         box.FindForm().Close()
+        ' Text given before the box is shown stays, without the hint.
+        Dim given As WaterTextBox = OnForm(New WaterTextBox With {.WaterTextNeeded = True, .WaterText = "Ledger name", .Text = "Cash"})
+        Assert.Equal("Cash", given.Text)
+        given.FindForm().Close()
     End Sub
 
     ''' <summary>Whether the box lets a typed key through, with the caret and selection given.</summary>
@@ -68,7 +78,7 @@ Public Class EntryTests
             Assert.Equal(c.Value, box.Text)
         Next
         box.Text = "34"
-        Assert.Equal("Thirty Four only", box.InWord().Trim())
+        Assert.Equal("Rs. Thirty Four only", box.InWord().Trim())
         box.FindForm().Close()
     End Sub
 
@@ -109,6 +119,17 @@ Public Class EntryTests
         ' The calendar button starts from today in the box's own format.
         CType(GetField(d, "myButton"), Button).PerformClick()
         Assert.Equal(Format(Date.Today, "dd-MM-yy"), d.Text)
+        ' An arrow key in the calendar keeps it open.
+        Dim cal As MonthCalendar = CType(GetField(d, "myCalender"), MonthCalendar)
+        cal.Focus()
+        Press(cal, Keys.Down)
+        Assert.True(cal.Focused)
+        Assert.NotNull(cal.Parent)
+        ' A shorter year layout keeps the year.
+        d.zDateFormat = MaskDate.eDateFormat.ddMMyyyy
+        d.Text = "15-12-2026"
+        d.zDateFormat = MaskDate.eDateFormat.ddMMyy
+        Assert.Equal("15-12-26", d.Text)
         d.FindForm().Close()
     End Sub
 
@@ -131,5 +152,17 @@ Public Class EntryTests
         Press(popup, Keys.Escape)
         Assert.False(popup.Visible)
         d.FindForm().Close()
+    End Sub
+    <Fact>
+    Public Sub DateControlsBuildUnderAMonthFirstCulture()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Assert.Equal(New Date(2069, 3, 31), GetField(New MaskDate, "eDate"))
+            Assert.Equal(New Date(2098, 3, 31), GetField(New TaltaTra.NextDateControl, "eDate"))
+            Assert.Equal(New Date(2098, 3, 31), GetField(New TaltaTra.DGV.DBNextDateCol, "eDate"))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 End Class

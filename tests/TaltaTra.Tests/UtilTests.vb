@@ -21,7 +21,7 @@ Public Class UtilTests
     <Fact>
     Public Sub NextUtilHelpers()
         Dim u As New TaltaTra.NextUtil
-        Assert.Equal("One crores Twenty Three lakhs Forty Five thousand Six hundred Seventy Eight only", u.Numeric2Word(12345678).Trim())
+        Assert.Equal("Rupees One crores Twenty Three lakhs Forty Five thousand Six hundred Seventy Eight only", u.Numeric2Word(12345678).Trim())
         Assert.Equal("Rupees One thousand Two hundred Thirty Four and paise Fifty only", u.Numeric2Word(1234.5).Trim())
         Assert.Equal("Rupees Nineteen and paise Forty only", u.Numeric2Word(19.4).Trim())
         Assert.Equal(14.0, u.EvaluateExpression("2+3*4"))
