@@ -223,6 +223,24 @@ Public Class HelpTests
         Assert.Equal("(1, 3)", box.MultySelectedIDs)
         Assert.Equal("Selected", box.Text)
         CloseDialogs(Sub() box.FindForm().Close(), Function(d) DialogResult.Cancel)
+        ' Ticking the row whose ID is 0 stands for all of them.
+        box = NewBox()
+        box.MultySelection = True
+        DatabaseTests.Setup(Dal, "Create Table HelpGroup (ID Int Primary Key, Name VarChar(20))",
+                            "Insert Into HelpGroup Values (0, 'Everyone')", "Insert Into HelpGroup Values (1, 'North')")
+        box.AddValidation("Select ID, Name From HelpGroup Where 1 = 1", "Name", {"ID", "Name"}, {"ID", "Name"}, {5, 20}, Keys.F1)
+        Dim forced As Integer = 0
+        AddHandler box.ForcedValidation, Sub(s) forced += 1
+        CloseDialogs(Sub() Press(box, Keys.F1), Function(f)
+                                                     Grid(f).CurrentCell = Grid(f)(2, 0)
+                                                     Press(f, Keys.Enter)
+                                                     Press(f, Keys.Escape)
+                                                     Return DialogResult.None
+                                                 End Function)
+        Assert.Equal("", box.MultySelectedIDs)
+        Assert.Equal("All", box.Text)
+        Assert.Equal(1, forced)
+        CloseDialogs(Sub() box.FindForm().Close(), Function(d) DialogResult.Cancel)
     End Sub
 
     <Fact>
@@ -276,5 +294,30 @@ Public Class HelpTests
         Assert.Equal(3, Find(Of ComboBox)(combo, "Cbo").Items.Count)
         Assert.Equal("West", combo.Text)
         f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DBTextBoxTakesFieldListsWithSpaces()
+        Dim cnn As New SqlConnection(Dal.GetConnectionString())
+        cnn.Open()
+        ' The program keeps this box to itself, so it is made by its name.
+        Dim box As WaterTextBox = CType(Activator.CreateInstance(GetType(WaterTextBox).Assembly.GetType("TaltaTra.FormControls.DBTextBox")), WaterTextBox)
+        Dim f As New Form
+        f.Controls.Add(New TextBox)
+        f.Controls.Add(box)
+        f.Show()
+        box.GetType().GetMethod("ValidateWith", {GetType(String), GetType(String), GetType(SqlConnection), GetType(String), GetType(String), GetType(String), GetType(Object), GetType(String)}).Invoke(box,
+            New Object() {"Select Code, Name From HelpLedger Where 1 = 1", "Code", cnn, "Code, Name", "Code, Name", "8, 20", Nothing, "New Master"})
+        Dim headers As String = ""
+        CloseDialogs(Sub() Press(box, Keys.F4), Function(pop)
+                                                     headers = String.Join(",", Grid(pop).Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) c.HeaderText))
+                                                     Search(pop).Text = "B"
+                                                     Press(pop, Keys.Enter)
+                                                     Return DialogResult.None
+                                                 End Function)
+        Assert.Equal("Code,Name", headers)
+        Assert.Equal("B2", box.Text)
+        f.Close()
+        cnn.Close()
     End Sub
 End Class
