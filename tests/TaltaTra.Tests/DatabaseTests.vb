@@ -116,6 +116,25 @@ Public Class DatabaseTests
                          Assert.False(offline.ExecuteQuery("Insert Into DalTrans Values (3)"))
                      End Sub)
     End Sub
+
+    <Fact>
+    Public Sub OldDalSkipsEmptyItemsAndNamesADeleteConflict()
+        Dim d As DAL = NewDal()
+        Setup(d, "Create Table OldGroup (GroupName VarChar(20) Not Null Primary Key)",
+              "Create Table OldLedger (Code VarChar(10) Primary Key, GroupName VarChar(20) References OldGroup (GroupName))",
+              "Insert Into OldGroup Values ('Cash')")
+        ' The program keeps this class to itself, so it is made by its name.
+        Dim old As Object = Activator.CreateInstance(GetType(DAL).Assembly.GetType("TaltaTra.OldDAL"), d.GetConnectionString())
+        Dim batch As New Collection
+        batch.Add("")
+        batch.Add("Insert Into OldLedger Values ('L1', 'Cash')")
+        batch.Add("")
+        Assert.True(old.Record_Manipulation(batch))
+        Assert.Equal("1", d.GetValue("Select Count(*) From OldLedger"))
+        batch.Add("Delete From OldGroup Where GroupName = 'Cash'")
+        Dim shown As List(Of String) = CloseDialogs(Sub() Assert.False(old.Record_Manipulation(batch)))
+        Assert.Contains("can not be deleted", Assert.Single(shown))
+    End Sub
 End Class
 
 Friend Module Fluent
