@@ -71,6 +71,8 @@ Public Class NextImageBox
             Me.ImageBox.Zoom = 100
             Me.ImageBox.AutoScrollMinSize = New Size(0, 0)
             FilePath = ofdImage.FileName
+            ' The picture shown before is released, with its file.
+            If Me.ImageBox.Image IsNot Nothing Then Me.ImageBox.Image.Dispose()
             Me.ImageBox.Image = tempImage
             ImageBox.ImageLocation = FilePath
             tempImage = Nothing
@@ -94,6 +96,7 @@ Public Class NextImageBox
 
     Private Sub tsbRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbRemove.Click
         If Not String.IsNullOrEmpty(ImageBox.ImageLocation) Then
+            If ImageBox.Image IsNot Nothing Then ImageBox.Image.Dispose()
             ImageBox.Image = Nothing
             ImageBox.ImageLocation = Nothing
             lblFileName.Text = Nothing
