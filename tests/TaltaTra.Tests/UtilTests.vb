@@ -13,6 +13,7 @@ Public Class UtilTests
         Assert.Equal("Rupees Nineteen Thousand Forty only", Words(19040))
         Assert.Equal("Rupees One Thousand only", Words(1000))
         Assert.Equal("Rupees Twenty Five Lakh only", Words(2500000))
+        Assert.Equal("Rupees Three Lakh Five Thousand only", Words(305000))
         Assert.Equal("Rupees One Crore Twenty Three Lakh Forty Five Thousand Six Hundred Seventy Eight only", Words(12345678))
         Assert.Equal("Rupees One Thousand Two Hundred Thirty Four And Fifty Paisa only", Words(1234.5))
         Assert.Equal("Rupees Thirteen only", Words(12.996))
