@@ -24,7 +24,6 @@ Public Class MasterBaseFrom
     Public MenuID As Long = 0 'menu
     Private ProjectNameX As String = "Project Name"
     Private LastButtonClick As String = ""
-    Private xForRefresh As Boolean = True
     Public LastKeyEvent As KeyEventArgs
     Public Property ConfirmationMsg() As Boolean
         Get
@@ -68,7 +67,6 @@ Public Class MasterBaseFrom
             ProjectNameX = Value
         End Set
     End Property
-    Private m1 As Message
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         ' &H10 is WM_CLOSE. Validation is turned off before the base handles the close, so a
         ' failing Validating handler on the focused field cannot keep the window open.
@@ -167,7 +165,7 @@ Public Class MasterBaseFrom
         AlterButtonI()
         ClearText()
         ' Setting Mode before the form is shown opens it directly in that mode.
-        If System.Convert.ToInt32(Len(Mode)) > 0 Then
+        If Len(Mode) > 0 Then
             Panel1.Enabled = True 'Set ChildForm True
         Else
             Panel1.Enabled = False
@@ -274,7 +272,7 @@ Public Class MasterBaseFrom
     Private Sub ButtonClicked()
         Me.AutoValidate = Windows.Forms.AutoValidate.Inherit
         AlterButtonI()
-        If System.Convert.ToInt32(Len(Mode)) > 0 Then
+        If Len(Mode) > 0 Then
             Panel1.Enabled = True 'Set ChildForm True
         Else
             Me.AutoValidate = Windows.Forms.AutoValidate.Disable
@@ -343,7 +341,6 @@ Public Class MasterBaseFrom
     End Sub
     Public Overridable Sub AlterButtonI(Optional ByVal ParamColl As Collection = Nothing)
         'Hide And Visible Button Which One Is Necessary
-        Dim strMode As String = ""
         ' Print and RecordCancel are not listed, so button visibility stays as it was in those
         ' modes.
         Select Case Mode
@@ -356,16 +353,8 @@ Public Class MasterBaseFrom
                 ButtonPrint.Visible = False
                 ' Delete mode has nothing to save, so Ok stays hidden.
                 ButtonOk.Visible = IIf(Mode = "Delete", False, True)
-                Select Case Mode
-                    Case "Add"
-                        strMode = "Add"
-                    Case "Edit"
-                        strMode = "Edit"
-                    Case "Delete"
-                        strMode = "Delete"
-                End Select
                 ' For example, FormText "Stock" in Edit mode shows as "Stock - Edit".
-                Me.Text = FormText & " - " & strMode
+                Me.Text = FormText & " - " & Mode
             Case ""
                 ButtonAdd.Visible = True
                 ButtonEdit.Visible = True

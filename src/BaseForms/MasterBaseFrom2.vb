@@ -38,9 +38,7 @@ Public Class MasterBaseFrom2
     Private LastButtonClick As String = ""
     Private PrintLocation As Integer
     Private CancelRecordLocation As Integer
-    Private m1 As System.Windows.Forms.Message
     Private flagFromSaveAndExit As Boolean = False
-    Private xForRefresh As Boolean = True
     Public Property ConfirmationMsg() As Boolean
         Get
             Return ConfirmMsg
@@ -67,12 +65,12 @@ Public Class MasterBaseFrom2
         End Set
     End Property
     ''' <summary>
-    ''' For window message 16, auto-validation is switched off before the base form handles it, so
+    ''' For WM_CLOSE (&amp;H10), auto-validation is switched off before the base form handles it, so
     ''' Validating handlers cannot block what that message does. Nothing in this method switches it
     ''' back on.
     ''' </summary>
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
-        If m.Msg = 16 Then
+        If m.Msg = &H10 Then 'WM_CLOSE
             Me.AutoValidate = Windows.Forms.AutoValidate.Disable
         End If
         MyBase.WndProc(m)
@@ -285,7 +283,6 @@ Public Class MasterBaseFrom2
         Me.AutoValidate = Windows.Forms.AutoValidate.Inherit
     End Sub
     Public Overridable Sub AlterButtonI(Optional ByVal ParamColl As Collection = Nothing)
-        Dim str As String = ""
         ' Modes without a case here, such as Print and RecordCancel, leave the toolbar and the
         ' caption unchanged.
         Select Case Mode
@@ -297,15 +294,7 @@ Public Class MasterBaseFrom2
                 ButtonPrint.Visible = False
                 ButtonOk.Visible = IIf(Mode = "Delete", False, True)
                 PanelOption.Focus()
-                Select Case Mode
-                    Case "Add"
-                        str = "Add"
-                    Case "Edit"
-                        str = "Edit"
-                    Case "Delete"
-                        str = "Delete"
-                End Select
-                Me.Text = FormText & " - " & str
+                Me.Text = FormText & " - " & Mode
             Case ""
                 ButtonAdd.Visible = True
                 ButtonEdit.Visible = True
@@ -364,23 +353,23 @@ Public Class MasterBaseFrom2
         If ConfirmMsg = True And Mode <> "" Then
             Select Case MsgID
                 Case MasterBaseFrom2.MsgType.RecordCancelConfirmation
-                    Return MessageBox.Show("Cancel?", ProjectNameX, MessageBoxButtons.YesNo, (MessageBoxIcon.None), (MessageBoxDefaultButton.Button1))
+                    Return MessageBox.Show("Cancel?", ProjectNameX, MessageBoxButtons.YesNo, MessageBoxIcon.None, MessageBoxDefaultButton.Button1)
                 Case MasterBaseFrom2.MsgType.RecordCanceled
-                    Return MessageBox.Show("Cancel Successfully", ProjectNameX, MessageBoxButtons.OK, (MessageBoxIcon.None), (MessageBoxDefaultButton.Button1))
+                    Return MessageBox.Show("Cancel Successfully", ProjectNameX, MessageBoxButtons.OK, MessageBoxIcon.None, MessageBoxDefaultButton.Button1)
                 Case MasterBaseFrom2.MsgType.CancelConfirmation
-                    Return MessageBox.Show("Quit?", ProjectNameX, MessageBoxButtons.YesNo, (MessageBoxIcon.None), (MessageBoxDefaultButton.Button1))
+                    Return MessageBox.Show("Quit?", ProjectNameX, MessageBoxButtons.YesNo, MessageBoxIcon.None, MessageBoxDefaultButton.Button1)
                 Case MasterBaseFrom2.MsgType.DeleteConfirmation
-                    Return MessageBox.Show("Delete?", ProjectNameX, MessageBoxButtons.YesNo, (MessageBoxIcon.None), (MessageBoxDefaultButton.Button1))
+                    Return MessageBox.Show("Delete?", ProjectNameX, MessageBoxButtons.YesNo, MessageBoxIcon.None, MessageBoxDefaultButton.Button1)
                 Case MasterBaseFrom2.MsgType.DeleteData
-                    Return MessageBox.Show("Deleted Successfully", ProjectNameX, MessageBoxButtons.OK, (MessageBoxIcon.None), (MessageBoxDefaultButton.Button1))
+                    Return MessageBox.Show("Deleted Successfully", ProjectNameX, MessageBoxButtons.OK, MessageBoxIcon.None, MessageBoxDefaultButton.Button1)
                 Case MasterBaseFrom2.MsgType.ExitConfirmation
-                    Return MessageBox.Show("Exit?", ProjectNameX, MessageBoxButtons.YesNo, (MessageBoxIcon.None), (MessageBoxDefaultButton.Button1))
+                    Return MessageBox.Show("Exit?", ProjectNameX, MessageBoxButtons.YesNo, MessageBoxIcon.None, MessageBoxDefaultButton.Button1)
                 Case MasterBaseFrom2.MsgType.SaveData
-                    Return MessageBox.Show("Saved Successfully", ProjectNameX, MessageBoxButtons.OK, (MessageBoxIcon.None), (MessageBoxDefaultButton.Button1))
+                    Return MessageBox.Show("Saved Successfully", ProjectNameX, MessageBoxButtons.OK, MessageBoxIcon.None, MessageBoxDefaultButton.Button1)
                 Case MasterBaseFrom2.MsgType.PrintDocument
                     ' The default button is the second one, so pressing Enter on this prompt
                     ' answers No.
-                    Return MessageBox.Show("Print?", ProjectNameX, MessageBoxButtons.YesNo, (MessageBoxIcon.None), (MessageBoxDefaultButton.Button2))
+                    Return MessageBox.Show("Print?", ProjectNameX, MessageBoxButtons.YesNo, MessageBoxIcon.None, MessageBoxDefaultButton.Button2)
             End Select
         Else
             Return DialogResult.OK
@@ -394,7 +383,7 @@ Public Class MasterBaseFrom2
                 ' of these members throws and is skipped. Only direct children of Panel1 are
                 ' checked, and the first blank one gets focus.
                 If Ctl.MustField And Ctl.Text = "" And Ctl.Enabled And Ctl.ReadOnly = False Then
-                    MessageBox.Show("'" & Ctl.MustFieldCaption & "' can not be left blank . . .", "Value Error  . . .", MessageBoxButtons.OK, (MessageBoxIcon.None), (MessageBoxDefaultButton.Button1))
+                    MessageBox.Show("'" & Ctl.MustFieldCaption & "' can not be left blank . . .", "Value Error  . . .", MessageBoxButtons.OK, MessageBoxIcon.None, MessageBoxDefaultButton.Button1)
                     Ctl.Focus() : Return False
                 End If
             Catch ex As Exception

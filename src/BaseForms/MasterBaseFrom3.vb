@@ -24,9 +24,7 @@ Public Class MasterBaseFrom3
     Private LastButtonClick As String = ""
     Private PrintLocation As Integer
     Private CancelRecordLocation As Integer
-    Private m1 As Message
     Private flagFromSaveAndExit As Boolean = False
-    Private xForRefresh As Boolean = True
     Public xUseByPassMethod As Boolean = False
     Public Property ConfirmationMsg() As Boolean
         Get
@@ -119,10 +117,10 @@ Public Class MasterBaseFrom3
 
     Private Sub MasterForm_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
 
-        ' Every typed apostrophe becomes a backtick (Chr(96)), so no field on this form or a
+        ' Every typed apostrophe becomes a backtick, so no field on this form or a
         ' derived one can receive an apostrophe from the keyboard.
         If e.KeyChar = "'" Then
-            e.KeyChar = Chr(96)
+            e.KeyChar = "`"
         End If
 
         ' Escape in Add or Edit goes through the Quit path and its confirmation. In any other mode
@@ -354,7 +352,6 @@ Public Class MasterBaseFrom3
     ''' modes "Print" and "RecordCancel" match no case, so the buttons keep their current state.
     ''' </summary>
     Public Overridable Sub AlterButtonI(Optional ByVal ParamColl As Collection = Nothing)
-        Dim sText As String = ""
         Select Case Mode
             Case "Add", "Edit", "Delete"
                 ButtonAdd.Visible = False
@@ -364,18 +361,9 @@ Public Class MasterBaseFrom3
                 ButtonPrint.Visible = False
                 ButtonOk.Visible = IIf(Mode = "Delete", False, True)
                 'Show Caption In Form's Caption
-
-                Select Case Mode
-                    Case "Add"
-                        sText = "Add"
-                    Case "Edit"
-                        sText = "Edit"
-                    Case "Delete"
-                        sText = "Delete"
-                End Select
                 ' For example, FormText "Master Form" in Edit mode gives the title "Master Form -
                 ' Edit".
-                Me.Text = FormText & " - " & sText
+                Me.Text = FormText & " - " & Mode
 
             Case ""
                 ButtonAdd.Visible = True

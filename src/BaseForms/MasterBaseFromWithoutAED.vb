@@ -104,7 +104,7 @@ Public Class MasterBaseFromWithoutAED
 
     ' KeyPreview is on, so every single quote typed anywhere on the form reaches the control as a
     ' backtick.
-    If CStr(e.KeyChar) = "'" Then e.KeyChar = "`"
+    If e.KeyChar = "'" Then e.KeyChar = "`"
     If e.KeyChar = Chr(27) Then ' Keys.Escape
       ' KeyDown has already asked about quitting for the default focus control, so KeyPress stops
       ' here to avoid a second prompt.
