@@ -26,7 +26,7 @@ Namespace DGV
 
                 ' Ensure that the cell used for the template is a CalendarCell.
                 If value IsNot Nothing AndAlso _
-                    Not GetType(CalendarCell).IsAssignableFrom(value.[GetType]()) _
+                    Not GetType(CalendarCell).IsAssignableFrom(value.GetType()) _
                     Then
                     Throw New InvalidCastException("Must be a CalendarCell")
                 End If

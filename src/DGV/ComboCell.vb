@@ -57,12 +57,12 @@ Namespace DGV
             Me.DropDownStyle = ComboBoxStyle.DropDown
         End Sub
 
-        Public Property EditingControlFormattedValue() As [Object] Implements IDataGridViewEditingControl.EditingControlFormattedValue
+        Public Property EditingControlFormattedValue() As Object Implements IDataGridViewEditingControl.EditingControlFormattedValue
             Get
                 Return Me.Text
             End Get
-            Set(ByVal value As [Object])
-                If TypeOf value Is [String] Then
+            Set(ByVal value As Object)
+                If TypeOf value Is String Then
                     Me.Text = CStr(value)
                 End If
             End Set

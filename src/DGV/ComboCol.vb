@@ -61,7 +61,7 @@ Namespace DGV
 
                 ' Ensure that the cell used for the template is a ComboCell.
                 If value IsNot Nothing AndAlso _
-                    Not GetType(ComboCell).IsAssignableFrom(value.[GetType]()) _
+                    Not GetType(ComboCell).IsAssignableFrom(value.GetType()) _
                     Then
                     Throw New InvalidCastException("Must be a ComboCell")
                 End If

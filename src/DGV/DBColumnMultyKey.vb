@@ -125,7 +125,7 @@ Partial Public Class DBColumnMultyKey
         End Get
     End Property
 #End Region
-#Region "E V A N T"
+#Region "E V E N T S"
 
 
     Private Sub DG_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
@@ -138,7 +138,7 @@ Partial Public Class DBColumnMultyKey
             If e.KeyCode = MasterHelpKeyX And CallMasterFormX Then
                 Call MasterCall()
                 dgvE = DataGridView
-                If String.IsNullOrEmpty((dgvE.CurrentCell.Value)) = False Then
+                If String.IsNullOrEmpty(dgvE.CurrentCell.Value) = False Then
                     If dgvE.zAutoRowAddition = True Then
                         If dgvE.zKeyColumnName = "" Then
                             If DataGridView.Columns(DataGridView.CurrentCell.ColumnIndex).Index = 2 Or _
@@ -171,7 +171,7 @@ Partial Public Class DBColumnMultyKey
                     If MK.Item(i).HelpKey = e.KeyCode Then
                         ShowHelp(DataGridView.CurrentRow.Index, i)
                         dgvE = DataGridView
-                        If String.IsNullOrEmpty((dgvE.CurrentCell.Value)) = False Then
+                        If String.IsNullOrEmpty(dgvE.CurrentCell.Value) = False Then
                             If dgvE.zAutoRowAddition = True Then
                                 If dgvE.zKeyColumnName = "" Then
                                     If DataGridView.Columns(DataGridView.CurrentCell.ColumnIndex).Index = 2 Or _
@@ -204,7 +204,7 @@ Partial Public Class DBColumnMultyKey
                             MasterForm = MasterForms(i)
                             Call MasterCall()
                             dgvE = DataGridView
-                            If String.IsNullOrEmpty((dgvE.CurrentCell.Value)) = False Then
+                            If String.IsNullOrEmpty(dgvE.CurrentCell.Value) = False Then
                                 If dgvE.zAutoRowAddition = True Then
                                     If dgvE.zKeyColumnName = "" Then
                                         If DataGridView.Columns(DataGridView.CurrentCell.ColumnIndex).Index = 2 Or _
@@ -261,7 +261,6 @@ Partial Public Class DBColumnMultyKey
         ' The popup sits 20 px left of the cell and one row height plus 30 px below its top. These
         ' positions apply only in combo style; otherwise 0,0 is passed.
         xPoint = ThisPoint.X - 20
-        ThisPoint = MyLocation(RowIndex, Me.Index)
         yPoint = ThisPoint.Y + DataGridView.Rows(RowIndex).Height + 30
         ' The first display field and label are passed separately from the full lists. Rows
         ' already used elsewhere are filtered out through NotInString.
@@ -558,8 +557,7 @@ Partial Public Class DBColumnMultyKey
                 XXleft = XXleft + DataGridView.Columns(i).Width
             End If
         Next
-        Dim ThisPoint As New Point(XXleft, XXtop)
-        Return ThisPoint
+        Return New Point(XXleft, XXtop)
     End Function
 
     Sub Initiate()

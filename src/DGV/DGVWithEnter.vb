@@ -13,8 +13,8 @@ Namespace DGV
             AllowUserToAddRows = False
             DefaultRows = 1
             ' Removing before adding means the Delete handler can never be attached twice.
-            RemoveHandler Me.KeyDown, AddressOf DgvWithEnter1_KeyDown
-            AddHandler Me.KeyDown, AddressOf DgvWithEnter1_KeyDown
+            RemoveHandler Me.KeyDown, AddressOf DeleteRow_KeyDown
+            AddHandler Me.KeyDown, AddressOf DeleteRow_KeyDown
         End Sub
 
 #Region "Properties"
@@ -104,7 +104,7 @@ Namespace DGV
             End If
         End Sub
 
-        Private Sub DgvWithEnter1_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+        Private Sub DeleteRow_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
             If zDeleteRowOnDelKey AndAlso e.KeyCode = Keys.Delete AndAlso CurrentRow IsNot Nothing AndAlso Not CurrentRow.IsNewRow Then
                 Rows.RemoveAt(CurrentRow.Index)
             End If

@@ -3,7 +3,6 @@ Namespace DGV
 Public Class TextCol : Inherits DataGridViewColumn
     Private MaxLen As Integer = 12
     Private TabStopX As Boolean = True
-    Private DefaultValueX As VariantType
     Private pwd As Char = Nothing
     Public Property TabStop() As Boolean
         Get
@@ -38,19 +37,19 @@ Public Class TextCol : Inherits DataGridViewColumn
 
     Public Overrides Property CellTemplate() As DataGridViewCell
         Get
-            Return (MyBase.CellTemplate)
+            Return MyBase.CellTemplate
         End Get
         Set(ByVal value As DataGridViewCell)
             ' Nothing passes unchecked. Any other value that fails the type test throws an
             ' InvalidCastException.
-            If value IsNot Nothing AndAlso Not GetType(TextCell).IsAssignableFrom(value.[GetType]()) Then
+            If value IsNot Nothing AndAlso Not GetType(TextCell).IsAssignableFrom(value.GetType()) Then
                 Throw New InvalidCastException("Must be a TextCell")
             End If
             MyBase.CellTemplate = value
         End Set
     End Property
 
-    Public Overrides Function Clone() As [Object]
+    Public Overrides Function Clone() As Object
         ' The base Clone copies only standard column state. Without these three copies a cloned
         ' column falls back to a length of 12, TabStop True and no mask.
         Dim dataGridViewCol As TextCol = CType(MyBase.Clone(), TextCol)
@@ -148,12 +147,12 @@ Class TextEditingControl : Inherits TextBox : Implements IDataGridViewEditingCon
     Private dataGridViewControl As DataGridView
     Private valueIsChanged As Boolean = False
     Private rowIndexNum As Integer
-    Public Overloads Property EditingControlFormattedValue() As [Object] Implements IDataGridViewEditingControl.EditingControlFormattedValue
+    Public Overloads Property EditingControlFormattedValue() As Object Implements IDataGridViewEditingControl.EditingControlFormattedValue
         Get
             Return Me.Text
         End Get
-        Set(ByVal value As [Object])
-            If TypeOf value Is [String] Then
+        Set(ByVal value As Object)
+            If TypeOf value Is String Then
                 Me.Text = CStr(value)
             End If
         End Set
@@ -272,7 +271,7 @@ Public Class XComboColumn : Inherits DataGridViewComboBoxColumn
     ''' These are placeholders that FillCombo and EditingControlShowing replace. Until a real
     ''' editing control is shown, SelectedIndex is -1.
     ''' </summary>
-    Private MyOwiningGrid As New DataGridView
+    Private MyOwningGrid As New DataGridView
     Private MyEditingCtl As New DataGridViewComboBoxEditingControl
     Private NoEditingCtl As New DataGridViewComboBoxEditingControl
     Private DT As New DataTable("DT")
@@ -283,9 +282,8 @@ Public Class XComboColumn : Inherits DataGridViewComboBoxColumn
     ''' Only base state is cloned. A clone has no query, DAL, data or button, so FillCombo must be
     ''' called on it again.
     ''' </summary>
-    Public Overrides Function Clone() As [Object]
-        Dim dataGridViewCol As XComboColumn = CType(MyBase.Clone(), XComboColumn)
-        Return dataGridViewCol
+    Public Overrides Function Clone() As Object
+        Return MyBase.Clone()
     End Function
 
     ''' <summary>
@@ -298,7 +296,7 @@ Public Class XComboColumn : Inherits DataGridViewComboBoxColumn
         Dim R As DataRow
         Qry = Query
         DalX = PDal
-        MyOwiningGrid = Me.DataGridView
+        MyOwningGrid = Me.DataGridView
         DT.Clear()
         DT = PDal.GetDataTable(Query)
         Me.Items.Clear()
@@ -307,16 +305,16 @@ Public Class XComboColumn : Inherits DataGridViewComboBoxColumn
         Next
         ' Removing the handlers before adding them stops repeated FillCombo calls on the same grid
         ' from subscribing twice.
-        RemoveHandler MyOwiningGrid.CellEnter, AddressOf DG_CellEnter
-        RemoveHandler MyOwiningGrid.CellLeave, AddressOf DG_CellLeave
-        RemoveHandler MyOwiningGrid.EditingControlShowing, AddressOf DG_EditingControlShowing
-        RemoveHandler MyOwiningGrid.RowHeadersWidthChanged, AddressOf DG_RowHeadersWidthChanged
-        RemoveHandler MyOwiningGrid.ColumnWidthChanged, AddressOf DG_ColumnWidthChanged
-        AddHandler MyOwiningGrid.CellEnter, AddressOf DG_CellEnter
-        AddHandler MyOwiningGrid.CellLeave, AddressOf DG_CellLeave
-        AddHandler MyOwiningGrid.EditingControlShowing, AddressOf DG_EditingControlShowing
-        AddHandler MyOwiningGrid.RowHeadersWidthChanged, AddressOf DG_RowHeadersWidthChanged
-        AddHandler MyOwiningGrid.ColumnWidthChanged, AddressOf DG_ColumnWidthChanged
+        RemoveHandler MyOwningGrid.CellEnter, AddressOf DG_CellEnter
+        RemoveHandler MyOwningGrid.CellLeave, AddressOf DG_CellLeave
+        RemoveHandler MyOwningGrid.EditingControlShowing, AddressOf DG_EditingControlShowing
+        RemoveHandler MyOwningGrid.RowHeadersWidthChanged, AddressOf DG_RowHeadersWidthChanged
+        RemoveHandler MyOwningGrid.ColumnWidthChanged, AddressOf DG_ColumnWidthChanged
+        AddHandler MyOwningGrid.CellEnter, AddressOf DG_CellEnter
+        AddHandler MyOwningGrid.CellLeave, AddressOf DG_CellLeave
+        AddHandler MyOwningGrid.EditingControlShowing, AddressOf DG_EditingControlShowing
+        AddHandler MyOwningGrid.RowHeadersWidthChanged, AddressOf DG_RowHeadersWidthChanged
+        AddHandler MyOwningGrid.ColumnWidthChanged, AddressOf DG_ColumnWidthChanged
         RemoveHandler B.Click, AddressOf Button_Click
         AddHandler B.Click, AddressOf Button_Click
         DTIndex.Columns.Clear()
@@ -326,19 +324,19 @@ Public Class XComboColumn : Inherits DataGridViewComboBoxColumn
         B.FlatStyle = FlatStyle.Standard
         B.ImageAlign = ContentAlignment.MiddleLeft
         B.UseVisualStyleBackColor = True
-        MyOwiningGrid.Parent.Controls.Add(B)
+        MyOwningGrid.Parent.Controls.Add(B)
         ' The button's right edge lines up with this column's right edge, summed over columns in
         ' Index order. For example, Left 10, row headers 40 and widths 100 and 80 for Index 0 to 1
         ' give LC 230, so the button's Left is 204.
-        Dim LC As Integer = MyOwiningGrid.Left + MyOwiningGrid.RowHeadersWidth
+        Dim LC As Integer = MyOwningGrid.Left + MyOwningGrid.RowHeadersWidth
         For I = 0 To Me.Index
-            LC = LC + MyOwiningGrid.Columns.Item(I).Width
+            LC = LC + MyOwningGrid.Columns.Item(I).Width
         Next
         B.UseVisualStyleBackColor = True
         ' Height minus 2 and Top plus 2 keep the button inside the header cell.
         B.Height = Me.HeaderCell.Size.Height - 2
         B.Width = 26
-        B.Top = MyOwiningGrid.Top + 2
+        B.Top = MyOwningGrid.Top + 2
         B.Left = LC - B.Width
         B.BringToFront()
         B.Visible = RefreshButton
@@ -363,7 +361,7 @@ Public Class XComboColumn : Inherits DataGridViewComboBoxColumn
             If e.ColumnIndex = Me.Index Then
                 'This line means:
                 'Setting the cell Tag (which is normally not used) to the value of selected value
-                MyOwiningGrid.CurrentCell.Tag = DT.Rows(MyEditingCtl.SelectedIndex).Item(0)
+                MyOwningGrid.CurrentCell.Tag = DT.Rows(MyEditingCtl.SelectedIndex).Item(0)
                 'Loop for current index table to check if we already set the selindex loro rowindex
                 For Each R As DataRow In DTIndex.Rows
                     ' DTIndex columns are untyped strings, so this is a late-bound comparison with
@@ -386,7 +384,7 @@ Public Class XComboColumn : Inherits DataGridViewComboBoxColumn
         End Try
     End Sub
     Private Sub DG_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs)
-        If MyOwiningGrid.CurrentCell.ColumnIndex = Me.Index Then
+        If MyOwningGrid.CurrentCell.ColumnIndex = Me.Index Then
             MyEditingCtl = e.Control
         End If
     End Sub
@@ -419,25 +417,25 @@ Public Class XComboColumn : Inherits DataGridViewComboBoxColumn
     ''' </summary>
     Private Sub DG_RowHeadersWidthChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim I As Integer
-        Dim LC As Integer = MyOwiningGrid.Left + MyOwiningGrid.RowHeadersWidth
+        Dim LC As Integer = MyOwningGrid.Left + MyOwningGrid.RowHeadersWidth
         For I = 0 To Me.Index
-            LC = LC + MyOwiningGrid.Columns.Item(I).Width
+            LC = LC + MyOwningGrid.Columns.Item(I).Width
         Next
         B.Height = Me.HeaderCell.Size.Height - 2
         B.Width = 26
-        B.Top = MyOwiningGrid.Top + 2
+        B.Top = MyOwningGrid.Top + 2
         B.Left = LC - B.Width
         B.BringToFront()
     End Sub
     Private Sub DG_ColumnWidthChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewColumnEventArgs)
         Dim I As Integer
-        Dim LC As Integer = MyOwiningGrid.Left + MyOwiningGrid.RowHeadersWidth
+        Dim LC As Integer = MyOwningGrid.Left + MyOwningGrid.RowHeadersWidth
         For I = 0 To Me.Index
-            LC = LC + MyOwiningGrid.Columns.Item(I).Width
+            LC = LC + MyOwningGrid.Columns.Item(I).Width
         Next
         B.Height = Me.HeaderCell.Size.Height - 2
         B.Width = 26
-        B.Top = MyOwiningGrid.Top + 2
+        B.Top = MyOwningGrid.Top + 2
         B.Left = LC - B.Width
         B.BringToFront()
     End Sub
@@ -455,7 +453,7 @@ Public Class XComboColumn : Inherits DataGridViewComboBoxColumn
         ' Each row's stored position is found again from the key in its cell Tag. A row whose key
         ' is gone loses its choice.
         For Each R In DTIndex.Select()
-            Dim Key As Object = MyOwiningGrid.Item(Me.Index, CInt(R.Item("RowIndex"))).Tag
+            Dim Key As Object = MyOwningGrid.Item(Me.Index, CInt(R.Item("RowIndex"))).Tag
             Dim Pos As Integer = -1
             For I As Integer = 0 To DT.Rows.Count - 1
                 If Object.Equals(DT.Rows(I).Item(0), Key) Then Pos = I

@@ -15,7 +15,6 @@ Namespace DGV
         ''' </summary>
         Dim MaxLen As Integer = 12
         Dim TabStopX As Boolean = True
-        Dim DefaultValueX As VariantType
         Dim pwd As Char = ""
         Dim msk As String = "00-00"
         Dim mskVal As String = "12-50"

@@ -63,7 +63,6 @@ Public Class DBNextDateCol
     Private FocusForeColorX As System.Drawing.Color = Color.White
     Private valType As ValidateType = ValidateType.AlwaysValidate
     Private MyDate As Globalization.CultureInfo
-    Private vShowBtn As Boolean = False
 
     Public Property zValidationWith() As ValidateType
         Get
@@ -325,10 +324,8 @@ End Class
 ''' </summary>
 Public Class NewNextDateCell
     Inherits DataGridViewTextBoxCell
-    Private btn As Button
     Private mCal As MonthCalendar
     Private pop As Form
-    Private ed As DataGridViewEditMode
     Private column As DBNextDateCol
     Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object,
                                                   ByVal dataGridViewCellStyle As System.Windows.Forms.DataGridViewCellStyle)
@@ -408,9 +405,6 @@ Public Class NewNextDateCell
     Protected Overrides Sub OnLeave(ByVal rowIndex As Integer, ByVal throughMouseClick As Boolean)
         MyBase.OnLeave(rowIndex, throughMouseClick)
 
-
-    End Sub
-    Private Sub Button_Click(sender As Object, e As EventArgs)
 
     End Sub
 
@@ -533,7 +527,6 @@ Public Class NewNextDateCell
     ''' skipped.
     ''' </summary>
     Private Function MyLocation(RowIndex As Integer, ColIndex As Integer) As Point
-        Dim pnt As Point
         Dim Ty As Integer = DataGridView.Top
         Dim Tx As Integer = DataGridView.Left
         Dim ctrl As Object = DataGridView
@@ -558,8 +551,7 @@ Public Class NewNextDateCell
             End If
         Next
 
-        pnt = New Point(Tx, Ty)
-        Return pnt
+        Return New Point(Tx, Ty)
     End Function
 
 End Class

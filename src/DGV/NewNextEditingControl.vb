@@ -178,7 +178,7 @@ Public Class NewNextEditingControl
         If AutoValidateBeforeAltC IsNot Nothing Then dataGridViewControl.FindForm.AutoValidate = AutoValidateBeforeAltC.Value : AutoValidateBeforeAltC = Nothing
     End Sub
 
-    Public ReadOnly Property RepositionEditingControlOnValueChange() As [Boolean] _
+    Public ReadOnly Property RepositionEditingControlOnValueChange() As Boolean _
                Implements IDataGridViewEditingControl.RepositionEditingControlOnValueChange
         Get
             Return False
