@@ -59,10 +59,8 @@ Public Class DAL
     End Function
 
     Public Function CreateConnectionString() As Boolean
-        Dim ConnectionString As String = ""
-        ConnectionString = GetConnectionString()
         Close()
-        Cnn.ConnectionString = ConnectionString
+        Cnn.ConnectionString = GetConnectionString()
         If Open() = True Then
             If Close() = True Then Return True
             Return False
@@ -97,8 +95,7 @@ Public Class DAL
     End Function
     Public Function CreateTrans() As SqlTransaction
         If Open() = True Then
-            Dim Tr As SqlTransaction = Cnn.BeginTransaction(IsolationLevel.RepeatableRead)
-            Return Tr
+            Return Cnn.BeginTransaction(IsolationLevel.RepeatableRead)
         Else
             Return Nothing
         End If
@@ -114,13 +111,13 @@ Public Class DAL
             'If it is not null then This Method was Called from another method
             'that has already started a transction
             Dim cmd As SqlCommand
-            Dim NeedToRollBack As SqlTransaction
+            Dim Trans As SqlTransaction
             If Tr Is Nothing Then
-                NeedToRollBack = Cnn.BeginTransaction(IsolationLevel.RepeatableRead)
+                Trans = Cnn.BeginTransaction(IsolationLevel.RepeatableRead)
             Else
-                NeedToRollBack = Tr
+                Trans = Tr
             End If
-            cmd = New SqlCommand("", Cnn, NeedToRollBack)
+            cmd = New SqlCommand("", Cnn, Trans)
             Try
                 Try
                     cmd.CommandType = CommandType.Text
@@ -135,16 +132,16 @@ Public Class DAL
                         Next
                     End If
                     ' A caller's transaction is committed, disposed and closed by the caller.
-                    If Tr Is Nothing Then NeedToRollBack.Commit()
+                    If Tr Is Nothing Then Trans.Commit()
                     Record_Manipulation = True
                 Catch SQLEx As SqlException
-                    NeedToRollBack.Rollback()
+                    Trans.Rollback()
                     ShowError(SQLEx)
                     Record_Manipulation = False
                 End Try
             Finally
                 cmd.Dispose()
-                If Tr Is Nothing Then NeedToRollBack.Dispose()
+                If Tr Is Nothing Then Trans.Dispose()
                 pQueryCollection.Clear()
             End Try
         Else : Return False
@@ -235,8 +232,8 @@ Public Class DAL
             Dim dt As New DataTable("PopTable")
             Dim cmd As New SqlCommand(Query, Cnn)
             cmd.CommandTimeout = 0
-            dt.Columns.Add("Select", System.Type.GetType("System.Boolean"))
-            dt.Columns(0).DefaultValue = IIf(MultySelectionX And SelectAllRowsX, True, False)
+            dt.Columns.Add("Select", GetType(Boolean))
+            dt.Columns(0).DefaultValue = MultySelectionX And SelectAllRowsX
             dt.Load(cmd.ExecuteReader)
             cmd.Dispose()
             dv.Table = dt
@@ -247,8 +244,7 @@ Public Class DAL
     End Function
     Public Function SQLReader(ByVal Query As String) As SQLReader
         If Open() Then
-            Dim Rdr As New SQLReader(Query, Cnn, Nothing)
-            SQLReader = Rdr
+            SQLReader = New SQLReader(Query, Cnn, Nothing)
         Else
             SQLReader = Nothing
         End If
@@ -256,8 +252,7 @@ Public Class DAL
     End Function
     Public Function SQLReader(ByVal Query As String, ByVal Tr As SqlTransaction) As SQLReader
         If Open() Then
-            Dim Rdr As New SQLReader(Query, Cnn, Tr)
-            Return Rdr
+            Return New SQLReader(Query, Cnn, Tr)
         End If
         Return Nothing
     End Function

@@ -20,8 +20,8 @@ Public Class MessageBox
     End Enum
 
     ''' <summary>
-    ''' Ok=0, Cancel=1, Yes=2 and No=3 must stay in step with the numbers btn_Click stores in
-    ''' btnCounter, because Message converts that number straight to this enum.
+    ''' btn_Click stores one of these in the Short btnCounter, and Message converts that number
+    ''' back to this enum.
     ''' </summary>
     Public Enum DialogResult
         Ok
@@ -64,7 +64,7 @@ Public Class MessageBox
 
     Private WithEvents btnOk, btnCancel, btnYes, btnNo As Button
     Private WithEvents pnlNextLogo As Panel
-    Private WithEvents lblHeaderDailogBox, lblDailogBox, lblLine As Label
+    Private WithEvents lblHeaderDialogBox, lblDialogBox, lblLine As Label
     Private WithEvents picBx As PictureBox
     Public frm As Form
 
@@ -108,18 +108,18 @@ Public Class MessageBox
     Private Sub FormattingMessage(ByVal headerMsg As String, ByVal msg As String, ByVal fontName As String, _
                                   ByVal fontStyle As FontStyle, ByVal fontSize As Decimal, ByVal fontColor As Color, _
                                   ByVal ButtonCounter As Short, ByVal FocusButton As Short)
-        lblHeaderDailogBox.Text = headerMsg
-        lblHeaderDailogBox.Font = New Font(fontName, fontSize, fontStyle)
-        lblHeaderDailogBox.ForeColor = fontColor
-        ResizeLabel(lblHeaderDailogBox)
+        lblHeaderDialogBox.Text = headerMsg
+        lblHeaderDialogBox.Font = New Font(fontName, fontSize, fontStyle)
+        lblHeaderDialogBox.ForeColor = fontColor
+        ResizeLabel(lblHeaderDialogBox)
 
-        lblDailogBox.Text = msg
-        ResizeLabel(lblDailogBox)
+        lblDialogBox.Text = msg
+        ResizeLabel(lblDialogBox)
 
         ' The message sits directly under the header, and the line sits 20 px under the message.
         ' The line's Top then positions the buttons and sets the form height.
-        SetLocation(lblDailogBox, lblHeaderDailogBox.Location.X, lblHeaderDailogBox.Height + lblHeaderDailogBox.Top)
-        SetLocation(lblLine, 1, lblDailogBox.Height + lblDailogBox.Top + 20)
+        SetLocation(lblDialogBox, lblHeaderDialogBox.Location.X, lblHeaderDialogBox.Height + lblHeaderDialogBox.Top)
+        SetLocation(lblLine, 1, lblDialogBox.Height + lblDialogBox.Top + 20)
 
         ' This must run after the line is placed, because button positions and form height are
         ' taken from lblLine.Top. It must also run before SetFocusButton, which reads the
@@ -133,10 +133,10 @@ Public Class MessageBox
     ''' <param name="FocusButton"></param>
     ''' <remarks></remarks>
     Private Sub SetFocusButton(ByVal FocusButton As Short)
-        ' IsAccessible marks which buttons VisibleButtonCounter showed. 0 focuses OK if shown,
-        ' else Yes. 1 focuses No in a Yes/No set, else Cancel when one is shown. 2 always focuses
-        ' Cancel.
-        If FocusButton = 0 Then
+        ' IsAccessible marks which buttons VisibleButtonCounter showed. Button1 focuses OK if
+        ' shown, else Yes. Button2 focuses No in a Yes/No set, else Cancel when one is shown.
+        ' Button3 always focuses Cancel.
+        If FocusButton = DefaultButton.Button1 Then
             If btnOk.IsAccessible Then
                 btnOk.Capture = True
                 btnOk.Select()
@@ -146,7 +146,7 @@ Public Class MessageBox
                 btnYes.Select()
                 btnYes.Focus()
             End If
-        ElseIf FocusButton = 1 Then
+        ElseIf FocusButton = DefaultButton.Button2 Then
             If btnYes.IsAccessible And btnNo.IsAccessible Then
                 btnNo.Capture = True
                 btnNo.Select()
@@ -156,7 +156,7 @@ Public Class MessageBox
                 btnCancel.Select()
                 btnCancel.Focus()
             End If
-        ElseIf FocusButton = 2 Then
+        ElseIf FocusButton = DefaultButton.Button3 Then
             btnCancel.Capture = True
             btnCancel.Select()
             btnCancel.Focus()
@@ -236,22 +236,21 @@ Public Class MessageBox
     ''' <remarks></remarks>
     Private Sub btn_Click(ByVal Sender As Object, ByVal e As EventArgs) Handles _
                             btnOk.Click, btnCancel.Click, btnYes.Click, btnNo.Click
-        ' Sender is typed Object, so the button is matched by its Name. The stored numbers equal
-        ' the DialogResult values: Ok 0, Cancel 1, Yes 2, No 3.
+        ' Sender is typed Object, so the button is matched by its Name.
         If Sender.Name = btnOk.Name Then
-            btnCounter = 0
+            btnCounter = DialogResult.Ok
         End If
 
         If Sender.Name = btnYes.Name Then
-            btnCounter = 2
+            btnCounter = DialogResult.Yes
         End If
 
         If Sender.Name = btnNo.Name Then
-            btnCounter = 3
+            btnCounter = DialogResult.No
         End If
 
         If Sender.Name = btnCancel.Name Then
-            btnCounter = 1
+            btnCounter = DialogResult.Cancel
         End If
 
         ' Closing the form ends ShowDialog in Message, which then reads btnCounter.
@@ -266,8 +265,8 @@ Public Class MessageBox
         ' Every call creates new controls and replaces frm, so each message gets a fresh form.
         Me.frm = New Form()
         Me.pnlNextLogo = New Panel()
-        Me.lblHeaderDailogBox = New Label()
-        Me.lblDailogBox = New Label()
+        Me.lblHeaderDialogBox = New Label()
+        Me.lblDialogBox = New Label()
         Me.lblLine = New Label()
         Me.picBx = New PictureBox
         Me.btnOk = New Button()
@@ -301,8 +300,8 @@ Public Class MessageBox
         'pnlNextLogo
         Me.pnlNextLogo.BackColor = System.Drawing.Color.Ivory
         Me.pnlNextLogo.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
-        Me.pnlNextLogo.Controls.Add(Me.lblDailogBox)
-        Me.pnlNextLogo.Controls.Add(Me.lblHeaderDailogBox)
+        Me.pnlNextLogo.Controls.Add(Me.lblDialogBox)
+        Me.pnlNextLogo.Controls.Add(Me.lblHeaderDialogBox)
         Me.pnlNextLogo.Controls.Add(Me.lblLine)
         Me.pnlNextLogo.Controls.Add(Me.btnOk)
         Me.pnlNextLogo.Controls.Add(Me.btnCancel)
@@ -315,23 +314,23 @@ Public Class MessageBox
         Me.pnlNextLogo.Size = New System.Drawing.Size(Me.frm.ClientSize.Width, Me.frm.ClientSize.Height)
         Me.pnlNextLogo.TabIndex = 0
 
-        'lblHeaderDailogBox
-        Me.lblHeaderDailogBox.BackColor = System.Drawing.Color.Ivory
-        Me.lblHeaderDailogBox.AutoSize = False
-        Me.lblHeaderDailogBox.Location = New System.Drawing.Point(90, 40)
-        Me.lblHeaderDailogBox.Name = "lblHeaderDailogBox"
-        Me.lblHeaderDailogBox.Visible = True
+        'lblHeaderDialogBox
+        Me.lblHeaderDialogBox.BackColor = System.Drawing.Color.Ivory
+        Me.lblHeaderDialogBox.AutoSize = False
+        Me.lblHeaderDialogBox.Location = New System.Drawing.Point(90, 40)
+        Me.lblHeaderDialogBox.Name = "lblHeaderDialogBox"
+        Me.lblHeaderDialogBox.Visible = True
         ' The label leaves a 90 px margin on each side. On the left this clears the picture at
         ' x=24, which is 58 px wide and ends at 82.
-        Me.lblHeaderDailogBox.Size = New System.Drawing.Size(Me.frm.ClientSize.Width - Me.lblHeaderDailogBox.Left * 2, Me.lblHeaderDailogBox.Size.Height)
+        Me.lblHeaderDialogBox.Size = New System.Drawing.Size(Me.frm.ClientSize.Width - Me.lblHeaderDialogBox.Left * 2, Me.lblHeaderDialogBox.Size.Height)
 
-        'lblDailogBox
-        Me.lblDailogBox.BackColor = System.Drawing.Color.Ivory
-        Me.lblDailogBox.AutoSize = False
-        Me.lblDailogBox.Location = New System.Drawing.Point(90, 45)
-        Me.lblDailogBox.Name = "lblDailogBox"
-        Me.lblDailogBox.Visible = True
-        Me.lblDailogBox.Size = New System.Drawing.Size(Me.frm.ClientSize.Width - Me.lblDailogBox.Left * 2, Me.lblDailogBox.Size.Height)
+        'lblDialogBox
+        Me.lblDialogBox.BackColor = System.Drawing.Color.Ivory
+        Me.lblDialogBox.AutoSize = False
+        Me.lblDialogBox.Location = New System.Drawing.Point(90, 45)
+        Me.lblDialogBox.Name = "lblDialogBox"
+        Me.lblDialogBox.Visible = True
+        Me.lblDialogBox.Size = New System.Drawing.Size(Me.frm.ClientSize.Width - Me.lblDialogBox.Left * 2, Me.lblDialogBox.Size.Height)
 
         'lblLine
         Me.lblLine.BackColor = System.Drawing.Color.Black
@@ -400,16 +399,16 @@ Public Class MessageBox
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub MeasureStrLen(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
-        Dim txt1 As String = String.Empty
-        If (lblHeaderDailogBox.Text.Length > lblDailogBox.Text.Length) Then
-            txt1 = lblHeaderDailogBox.Text
+        Dim longerText As String = String.Empty
+        If (lblHeaderDialogBox.Text.Length > lblDialogBox.Text.Length) Then
+            longerText = lblHeaderDialogBox.Text
         Else
-            txt1 = lblDailogBox.Text
+            longerText = lblDialogBox.Text
         End If
         ' This overload measures at 15 pt Segoe UI and resizes both labels from the result.
-        sz = e.Graphics.MeasureString(txt1, New Font("Segoe UI", 15, FontStyle.Regular))
-        ResizeLabel(lblHeaderDailogBox)
-        ResizeLabel(lblDailogBox)
+        sz = e.Graphics.MeasureString(longerText, New Font("Segoe UI", 15, FontStyle.Regular))
+        ResizeLabel(lblHeaderDialogBox)
+        ResizeLabel(lblDialogBox)
     End Sub
     ''' <summary>
     ''' Get Message Length.
@@ -420,18 +419,18 @@ Public Class MessageBox
     Private Sub MeasureStrLen(Optional ByVal headerMsg As String = "", _
                               Optional ByVal msg As String = "", _
                               Optional ByVal fontsize As Short = 12)
-        Dim txt1 As String = String.Empty
+        Dim longerText As String = String.Empty
         Dim g As System.Drawing.Graphics = frm.CreateGraphics()
 
         ' The longer text is picked by character count, not by drawn width. When the lengths are
         ' equal, msg is measured.
         If (headerMsg.Length > msg.Length) Then
-            txt1 = headerMsg
+            longerText = headerMsg
         Else
-            txt1 = msg
+            longerText = msg
         End If
 
-        sz = g.MeasureString(txt1, New Font("Segoe UI", fontsize, FontStyle.Regular))
+        sz = g.MeasureString(longerText, New Font("Segoe UI", fontsize, FontStyle.Regular))
     End Sub
     ''' <summary>
     ''' Get Label Length
@@ -483,7 +482,7 @@ Public Class MessageBox
         ' ShowDialog raises an error on a form that is already visible, so the form is hidden
         ' first.
         frm.Hide()
-        btnCounter = 0
+        btnCounter = DialogResult.Ok
         frm.ShowDialog()
 
         ' The Short in btnCounter is converted to the DialogResult enum by value.

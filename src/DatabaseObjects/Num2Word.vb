@@ -20,7 +20,7 @@ Public Class Num2Word
 
     End Sub
     Public Function getValue() As String
-        Return myfunc()
+        Return InWords()
     End Function
     ''' <summary>
     ''' Has words for 0 to 20, the tens up to 90, and 100. Zero maps to an empty string.
@@ -67,96 +67,87 @@ Public Class Num2Word
         End Select
     End Function
 
-    Private Function myfunc() As String
+    Private Function InWords() As String
         Dim a, b As Integer
         Dim d As Decimal
-        myfunc = ""
+        InWords = ""
         a = 0
-        Dim mynum As Integer = 0
+        Dim Remaining As Integer = 0
 
-        ' mynum is an Integer, so amounts above 2,147,483,647 overflow here. Zero or negative
+        ' Remaining is an Integer, so amounts above 2,147,483,647 overflow here. Zero or negative
         ' amounts skip the loop and leave no rupees text.
-        mynum = Int(xAmount)
-        ' Each pass removes the highest group still present, and the loop stops when mynum reaches
-        ' 0.
-        While mynum.ToString().Length > 0 And mynum > 0
+        Remaining = Int(xAmount)
+        ' Each pass removes the highest group still present, and the loop stops when Remaining
+        ' reaches 0.
+        While Remaining > 0
 
-            If mynum \ 10000000 >= 1 Then ' Crore
+            If Remaining \ 10000000 >= 1 Then ' Crore
                 ' A group up to 20 has its own word; above that it is a tens word and a units word.
-                a = IIf(mynum \ 10000000 > 20, ((mynum \ 10000000) \ 10) * 10, mynum \ 10000000) ' for Tenthes Place
-                b = IIf(mynum \ 10000000 > 20, (mynum \ 10000000) Mod 10, 0)    ' for Single Digit Place
+                a = IIf(Remaining \ 10000000 > 20, ((Remaining \ 10000000) \ 10) * 10, Remaining \ 10000000) ' for Tenthes Place
+                b = IIf(Remaining \ 10000000 > 20, (Remaining \ 10000000) Mod 10, 0)    ' for Single Digit Place
 
                 If a > 0 Then
-                    If myfunc <> "" Then
-                        myfunc = myfunc
-                    End If
-                    myfunc = myfunc + Words(a) + " "
+                    InWords = InWords + Words(a) + " "
                 End If
 
                 If b > 0 Then
-                    myfunc = myfunc + Words(b) + " "
+                    InWords = InWords + Words(b) + " "
                 End If
-                myfunc = myfunc + "Crore "
-                mynum = mynum Mod 10000000
-            ElseIf mynum \ 100000 >= 1 Then 'Lakhs
+                InWords = InWords + "Crore "
+                Remaining = Remaining Mod 10000000
+            ElseIf Remaining \ 100000 >= 1 Then 'Lakhs
                 ' A group up to 20 has its own word; above that it is a tens word and a units word.
-                a = IIf(mynum \ 100000 > 20, ((mynum \ 100000) \ 10) * 10, mynum \ 100000)
-                b = IIf(mynum \ 100000 > 20, (mynum \ 100000) Mod 10, 0)
+                a = IIf(Remaining \ 100000 > 20, ((Remaining \ 100000) \ 10) * 10, Remaining \ 100000)
+                b = IIf(Remaining \ 100000 > 20, (Remaining \ 100000) Mod 10, 0)
 
                 If a > 0 Then
-                    If myfunc <> "" Then
-                        myfunc = myfunc
-                    End If
-                    myfunc = myfunc + Words(a) + " "
+                    InWords = InWords + Words(a) + " "
                 End If
 
                 If b > 0 Then
-                    myfunc = myfunc + Words(b) + " "
+                    InWords = InWords + Words(b) + " "
                 End If
-                myfunc = myfunc + "Lakh "
-                mynum = mynum Mod 100000
-            ElseIf mynum \ 1000 >= 1 Then ' Thousand
+                InWords = InWords + "Lakh "
+                Remaining = Remaining Mod 100000
+            ElseIf Remaining \ 1000 >= 1 Then ' Thousand
                 ' A group up to 20 has its own word; above that it is a tens word and a units word.
-                a = IIf(mynum \ 1000 > 20, ((mynum \ 1000) \ 10) * 10, mynum \ 1000)
-                b = IIf(mynum \ 1000 > 20, (mynum \ 1000) Mod 10, 0)
+                a = IIf(Remaining \ 1000 > 20, ((Remaining \ 1000) \ 10) * 10, Remaining \ 1000)
+                b = IIf(Remaining \ 1000 > 20, (Remaining \ 1000) Mod 10, 0)
 
                 If a > 0 Then
-                    If myfunc <> "" Then
-                        myfunc = myfunc
-                    End If
-                    myfunc = myfunc + Words(a) + " "
+                    InWords = InWords + Words(a) + " "
                 End If
 
                 If b > 0 Then
-                    myfunc = myfunc + Words(b) + " "
+                    InWords = InWords + Words(b) + " "
                 End If
-                myfunc = myfunc + "Thousand "
-                mynum = mynum Mod 1000
-            ElseIf mynum \ 100 >= 1 Then ' Hundred
-                myfunc = myfunc + Words(mynum \ 100) + " Hundred "
-                mynum = mynum Mod 100
-            ElseIf mynum >= 11 And mynum <= 19 Then ' Teens
-                myfunc = myfunc + Words(mynum) + " "
-                mynum = mynum \ 100
-            ElseIf mynum \ 10 >= 1 Then ' Tenthes
-                Dim kk As Boolean
+                InWords = InWords + "Thousand "
+                Remaining = Remaining Mod 1000
+            ElseIf Remaining \ 100 >= 1 Then ' Hundred
+                InWords = InWords + Words(Remaining \ 100) + " Hundred "
+                Remaining = Remaining Mod 100
+            ElseIf Remaining >= 11 And Remaining <= 19 Then ' Teens
+                InWords = InWords + Words(Remaining) + " "
+                Remaining = Remaining \ 100
+            ElseIf Remaining \ 10 >= 1 Then ' Tenthes
+                Dim EndsInZero As Boolean
                 ' A tens value ending in 0, such as 40, has no units word, so the loop exits after
                 ' writing it.
-                kk = mynum.ToString().EndsWith("0")
+                EndsInZero = Remaining.ToString().EndsWith("0")
 
-                myfunc = myfunc + Words((mynum \ 10) * 10) + " "
-                mynum = mynum Mod 10
-                If kk = True Then
+                InWords = InWords + Words((Remaining \ 10) * 10) + " "
+                Remaining = Remaining Mod 10
+                If EndsInZero = True Then
                     Exit While
                 End If
             Else    'Single digit
-                myfunc = myfunc + Words(mynum) + " "
-                mynum = mynum \ 10
+                InWords = InWords + Words(Remaining) + " "
+                Remaining = Remaining \ 10
             End If
         End While
-        If myfunc <> "" Then
+        If InWords <> "" Then
             ' The RS prefix is added only when the whole part produced words.
-            myfunc = xRS + " " + myfunc
+            InWords = xRS + " " + InWords
         End If
 
         ' Example: 12.75 gives a fraction of 0.75, and 0.75 × 100 rounded gives 75 paisa.
@@ -170,31 +161,28 @@ Public Class Num2Word
             b = Val(Mid(d, 2, 1))
 
             If a > 0 Then
-                If myfunc <> "" Then
-                    myfunc = myfunc + " And "
+                If InWords <> "" Then
+                    InWords = InWords + " And "
                 End If
-                myfunc = myfunc + Words(a) + " "
+                InWords = InWords + Words(a) + " "
             End If
 
             If b > 0 Then
-                If myfunc <> "" Then
-                    myfunc = myfunc + ""
-                End If
-                myfunc = myfunc + Words(b) + " "
+                InWords = InWords + Words(b) + " "
             End If
-            myfunc = myfunc + xPs
+            InWords = InWords + xPs
         ElseIf d > 0 Then
-            If myfunc <> "" Then
-                myfunc = myfunc + " And "
+            If InWords <> "" Then
+                InWords = InWords + " And "
             End If
-            myfunc = myfunc + Words(ToInt64(d)) + " " + xPs
+            InWords = InWords + Words(ToInt64(d)) + " " + xPs
 
         End If
 
         ' "only" is appended only when some text exists, so an amount of zero returns an empty
         ' string.
-        If myfunc <> "" Then
-            myfunc = myfunc + " only"
+        If InWords <> "" Then
+            InWords = InWords + " only"
         End If
     End Function
 End Class

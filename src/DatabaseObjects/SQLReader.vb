@@ -3,7 +3,7 @@ Namespace DatabaseObjects
   
     ''' <summary>
     ''' Loads the whole result into memory so the position can move both forward and backward.
-    ''' Columns are made writable so the Fields setters can change values in columns that loading
+    ''' Columns are made writable so the Item setters can change values in columns that loading
     ''' marked read-only.
     ''' </summary>
     Public Class SQLReader
@@ -11,7 +11,7 @@ Namespace DatabaseObjects
 
     Private Dt As System.Data.DataTable = New DataTable("ReaderX")
     ''' <summary>
-    ''' Starts at row 0, so Fields reads the first row before any call to Read.
+    ''' Starts at row 0, so Item reads the first row before any call to Read.
     ''' </summary>
     Private XRecordIndex As Integer = 0
 
@@ -72,7 +72,7 @@ Namespace DatabaseObjects
         End Set
     End Property
     ''' <summary>
-    ''' Check this before using Fields. On an empty table, the row lookup throws.
+    ''' Check this before using Item. On an empty table, the row lookup throws.
     ''' </summary>
     Public ReadOnly Property HasRows() As Boolean
         Get
@@ -95,8 +95,7 @@ Namespace DatabaseObjects
         Finalize()
     End Sub
     Public Sub Load(ByVal Query As String, ByVal Cnn As SqlClient.SqlConnection, Optional ByVal Tr As SqlClient.SqlTransaction = Nothing)
-        ' Assigning Nothing to an Integer sets it to 0.
-        Me.XRecordIndex = Nothing
+        Me.XRecordIndex = 0
         Dim Comm As New SqlClient.SqlCommand(Query, Cnn, Tr)
         Me.Dt.Rows.Clear()
         Me.Dt.Columns.Clear()
@@ -130,7 +129,7 @@ Namespace DatabaseObjects
     ''' Any value other than ToFirstPosition moves to the last row. On an empty table this sets the
     ''' index to -1.
     ''' </summary>
-    Public Function Reset(Optional ByVal RT As ResetType = 1) As Boolean
+    Public Function Reset(Optional ByVal RT As ResetType = ResetType.ToFirstPosition) As Boolean
         Try
             If RT = ResetType.ToFirstPosition Then
                 XRecordIndex = 0
