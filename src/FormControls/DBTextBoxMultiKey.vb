@@ -634,7 +634,7 @@ Public Class DBTextBoxMultiKey
 
     Dim OldLabelFontColor As Color
 
-    Private Sub DBTextBox_GotFocus(sender As Object, e As System.EventArgs) Handles Me.GotFocus
+    Private Sub DBTextBoxMultiKey_GotFocus(sender As Object, e As System.EventArgs) Handles Me.GotFocus
         If Not String.IsNullOrEmpty(LabelNameX.Text) Then
             OldLabelFontColor = LabelNameX.ForeColor
             LabelNameX.ForeColor = Color.Blue
@@ -642,7 +642,7 @@ Public Class DBTextBoxMultiKey
 
     End Sub
 
-    Private Sub DBTextBox_LostFocus(sender As Object, e As System.EventArgs) Handles Me.LostFocus
+    Private Sub DBTextBoxMultiKey_LostFocus(sender As Object, e As System.EventArgs) Handles Me.LostFocus
         If Not String.IsNullOrEmpty(LabelNameX.Text) Then
             LabelNameX.ForeColor = OldLabelFontColor
         End If

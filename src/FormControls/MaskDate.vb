@@ -28,11 +28,6 @@ Public Class MaskDate
     Dim FocusForeColorX As Color = Color.White       'change fore color for focusable
     Dim MyDate As System.Globalization.CultureInfo
     Dim txtMask As String = ""  'variable for mask
-    Dim MakeCaps As Boolean = False    'to capitallize the alphabet
-    Dim IsSpaceKey As Boolean = False   'to check the space key
-    Dim IsShiftKey As Keys    'to check the shift key
-    Dim IsShiftKeyPressed As Boolean = False   'to check when the shift key is pressed
-    Dim IsCapsLockPressed As Boolean = False   'to check when the capslock is pressed
     Dim FirstTimeEnter As Boolean = False    'to enable the enter only once
 
     Private xCalenderVisible As Boolean = False
@@ -58,14 +53,14 @@ Public Class MaskDate
     ''' The default label is a new one with no text, so nothing is highlighted until a label with
     ''' text is assigned. The old colour is saved on every focus and restored on LostFocus.
     ''' </summary>
-    Private Sub DBTextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
+    Private Sub MaskDate_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
         If Not String.IsNullOrEmpty(LabelNameX.Text) Then
             OldLabelFontColor = LabelNameX.ForeColor
             LabelNameX.ForeColor = Color.Blue
         End If
     End Sub
 
-    Private Sub DBTextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
+    Private Sub MaskDate_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
         If Not String.IsNullOrEmpty(LabelNameX.Text) Then
             LabelNameX.ForeColor = OldLabelFontColor
         End If

@@ -24,7 +24,7 @@ Public Class NumericTextObject
             LabelNameX = Value
         End Set
     End Property
-    Private Sub DBTextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) _
+    Private Sub NumericTextObject_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) _
                                              Handles MyBase.GotFocus
 
         ' The default label has empty text, so nothing is recoloured until a label with text is
@@ -36,7 +36,7 @@ Public Class NumericTextObject
 
     End Sub
 
-    Private Sub DBTextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) _
+    Private Sub NumericTextObject_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) _
                                         Handles MyBase.LostFocus
 
         If Not String.IsNullOrEmpty(LabelNameX.Text) Then

@@ -45,7 +45,7 @@ Namespace FormControls
 
         Dim OldLabelFontColor As Color
 
-        Private Sub DBTextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
+        Private Sub WaterTextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
             ' Make label blue here
             If Not String.IsNullOrEmpty(LabelNameX.Text) Then
                 ' The label's own colour is saved here so LostFocus restores it rather than a
@@ -56,7 +56,7 @@ Namespace FormControls
 
         End Sub
 
-        Private Sub DBTextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
+        Private Sub WaterTextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
             ' Make label same as normal here
             If Not String.IsNullOrEmpty(LabelNameX.Text) Then
                 LabelNameX.ForeColor = OldLabelFontColor

@@ -6,7 +6,7 @@ Public Class XCombo
     Private XTable As New DataTable("XTable")
     Private Qry As String
     Private DalX As DatabaseObjects.DAL
-    Private Varrefreshbutton As Boolean = True
+    Private RefreshButtonX As Boolean = True
 
     Private Sub XCombo_Load(sender As Object, e As EventArgs) Handles Me.Load
         ButtonX.UseVisualStyleBackColor = True
@@ -35,7 +35,7 @@ Public Class XCombo
             Tag = Nothing
         End If
         ' Reapplied so the button and the sizes are laid out again after each fill.
-        RefreshButton = VARrefreshbutton
+        RefreshButton = RefreshButtonX
         RaiseEvent Filled(Me)
     End Sub
 
@@ -97,11 +97,11 @@ Public Class XCombo
 
     Public Property RefreshButton() As Boolean
         Get
-            Return Varrefreshbutton
+            Return RefreshButtonX
         End Get
         Set(ByVal value As Boolean)
             ButtonX.Visible = value
-            Varrefreshbutton = value
+            RefreshButtonX = value
             SetSizes()
         End Set
     End Property
