@@ -29,39 +29,39 @@ Namespace HelpComponents
             DisplayFields = DisplayFields & ","
             FieldLabels = FieldLabels & ","
             FieldSizes = FieldSizes & ","
-            Dim GetCompSAmt = ""
+            Dim Word = ""
 
             Dim Z = 0
             For I = 1 To Len(DisplayFields)
                 If Mid(DisplayFields, I, 1) <> "," Then
-                    GetCompSAmt = GetCompSAmt & Mid(DisplayFields, I, 1)
+                    Word = Word & Mid(DisplayFields, I, 1)
                 Else
-                    DsplFlds(Z) = GetCompSAmt
-                    GetCompSAmt = ""
+                    DsplFlds(Z) = Word
+                    Word = ""
                     Z = Z + 1
                 End If
             Next
 
-            GetCompSAmt = ""
+            Word = ""
             Z = 0
             For I = 1 To Len(FieldLabels)
                 If Mid(FieldLabels, I, 1) <> "," Then
-                    GetCompSAmt = GetCompSAmt & Mid(FieldLabels, I, 1)
+                    Word = Word & Mid(FieldLabels, I, 1)
                 Else
-                    LabelX(Z) = GetCompSAmt
-                    GetCompSAmt = ""
+                    LabelX(Z) = Word
+                    Word = ""
                     Z = Z + 1
                 End If
             Next
-            GetCompSAmt = ""
+            Word = ""
             Z = 0
             For I = 1 To Len(FieldSizes)
                 If Mid(FieldSizes, I, 1) <> "," Then
-                    GetCompSAmt = GetCompSAmt & Mid(FieldSizes, I, 1)
+                    Word = Word & Mid(FieldSizes, I, 1)
                 Else
                     ' Val reads leading digits only, so "120px" gives 120 and "abc" gives 0.
-                    SizeX(Z) = Val(GetCompSAmt)
-                    GetCompSAmt = ""
+                    SizeX(Z) = Val(Word)
+                    Word = ""
                     Z = Z + 1
                 End If
             Next
@@ -93,23 +93,20 @@ Namespace HelpComponents
 
         Public ReadOnly Property GetCM() As CurrencyManager
             Get
-                Dim CM As CurrencyManager = CurrencyManagerX
-                GetCM = CM
+                Return CurrencyManagerX
             End Get
         End Property
 
 
         Private ReadOnly Property GetDataView() As DataView
             Get
-                Dim DV As DataView = DataViewX
-                GetDataView = DV
+                Return DataViewX
             End Get
         End Property
 
         Public ReadOnly Property State() As Boolean
             Get
-                Dim R As Boolean = B
-                State = R
+                Return B
             End Get
         End Property
         ''' <summary>
@@ -249,38 +246,38 @@ Namespace HelpComponents
             DisplayFields = DisplayFields & ","
             FieldLabels = FieldLabels & ","
             FieldSizes = FieldSizes & ","
-            Dim GetCompSAmt = ""
+            Dim Word = ""
 
             Dim Z = 0
             For I = 1 To Len(DisplayFields)
                 If Mid(DisplayFields, I, 1) <> "," Then
-                    GetCompSAmt = GetCompSAmt & Mid(DisplayFields, I, 1)
+                    Word = Word & Mid(DisplayFields, I, 1)
                 Else
-                    DsplFlds(Z) = GetCompSAmt
-                    GetCompSAmt = ""
+                    DsplFlds(Z) = Word
+                    Word = ""
                     Z = Z + 1
                 End If
             Next
 
-            GetCompSAmt = ""
+            Word = ""
             Z = 0
             For I = 1 To Len(FieldLabels)
                 If Mid(FieldLabels, I, 1) <> "," Then
-                    GetCompSAmt = GetCompSAmt & Mid(FieldLabels, I, 1)
+                    Word = Word & Mid(FieldLabels, I, 1)
                 Else
-                    LabelX(Z) = GetCompSAmt
-                    GetCompSAmt = ""
+                    LabelX(Z) = Word
+                    Word = ""
                     Z = Z + 1
                 End If
             Next
-            GetCompSAmt = ""
+            Word = ""
             Z = 0
             For I = 1 To Len(FieldSizes)
                 If Mid(FieldSizes, I, 1) <> "," Then
-                    GetCompSAmt = GetCompSAmt & Mid(FieldSizes, I, 1)
+                    Word = Word & Mid(FieldSizes, I, 1)
                 Else
-                    SizeX(Z) = Val(GetCompSAmt)
-                    GetCompSAmt = ""
+                    SizeX(Z) = Val(Word)
+                    Word = ""
                     Z = Z + 1
                 End If
             Next

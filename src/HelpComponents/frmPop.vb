@@ -58,7 +58,7 @@ Public Class frmPop
         End Select
     End Sub
     Private Sub frmPop_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        ' The form is hidden while the grid is rebuilt and resized, then shown at 518.
+        ' The form is hidden while the grid is rebuilt and resized, then shown again.
         Me.Visible = False
         Editing = 1
         DataGridX.DataSource = Nothing
@@ -66,10 +66,10 @@ Public Class frmPop
         CurrencyManagerX = Me.BindingContext(DataViewX)
         DataGridX.DataSource = DataViewX
         Dim i As Integer = 0
-        Dim c As Integer
+        Dim ScreenMargin As Integer
         For Each dc As DataColumn In DataViewX.Table.Columns
-            ' This relies on the grid columns, regenerated at 504, being in the same order as the
-            ' table columns.
+            ' This relies on the grid columns, generated from the DataSource just set, being in the
+            ' same order as the table columns.
             If dc.DataType Is GetType(Decimal) Or dc.DataType Is GetType(Double) Or dc.DataType Is GetType(Long) Or dc.DataType Is GetType(Integer) Then
                 DataGridX.Columns(i).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             End If
@@ -96,15 +96,15 @@ Public Class frmPop
             End If
         Catch
         End Try
-        c = 10
+        ScreenMargin = 10
         ' These steps keep the form on screen with a 10 pixel margin. If it runs past the bottom,
-        ' it moves up by its height plus 25 (c / 2 + 20).
-        If Me.Right + c > My.Computer.Screen.Bounds.Right Then
-            Me.Left = Me.Left - (Me.Right - My.Computer.Screen.Bounds.Right + c)
+        ' it moves up by its height plus 25 (ScreenMargin / 2 + 20).
+        If Me.Right + ScreenMargin > My.Computer.Screen.Bounds.Right Then
+            Me.Left = Me.Left - (Me.Right - My.Computer.Screen.Bounds.Right + ScreenMargin)
         End If
 
-        If Me.Bottom + c > My.Computer.Screen.Bounds.Bottom Then
-            Me.Top = Me.Top - (Me.Height + c / 2 + 20)
+        If Me.Bottom + ScreenMargin > My.Computer.Screen.Bounds.Bottom Then
+            Me.Top = Me.Top - (Me.Height + ScreenMargin / 2 + 20)
         End If
 
     End Sub
@@ -340,7 +340,7 @@ Public Class frmPop
 
     End Sub
 
-    Private Sub dg3_CurrentCellDirtyStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridX.CurrentCellDirtyStateChanged
+    Private Sub DataGridX_CurrentCellDirtyStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridX.CurrentCellDirtyStateChanged
         Dim CRow As Integer
         ' The edit is committed at once so a checkbox change takes effect immediately instead of
         ' when the cell is left.
@@ -361,7 +361,7 @@ Public Class frmPop
     End Sub
 
     Private Sub DataGridX_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridX.DoubleClick
-        B = IIf(DataGridX.Rows.Count = 0, False, True)
+        B = DataGridX.Rows.Count <> 0
         ReturnDataRow()
         Me.Close()
     End Sub
@@ -416,7 +416,7 @@ Public Class frmPop
     End Sub
     Private Sub DataGridSearch_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGridSearch.KeyDown
         If e.KeyCode = Keys.Enter Then
-            B = IIf(DataGridX.Rows.Count = 0, False, True)
+            B = DataGridX.Rows.Count <> 0
             ReturnDataRow()
             Me.Close()
         ElseIf e.KeyCode = Keys.Down Or e.KeyCode = Keys.Up Then
