@@ -59,8 +59,6 @@ Public Class Form1
         Dim supportedFormats As Guid() = {ImageFormat.Png.Guid, ImageFormat.Tiff.Guid}
         Dim formats As List(Of Guid) = New List(Of Guid)(supportedFormats)
         ' get a list of codecs, create an open file dialog and save file dialog filter.
-        Dim idx As Integer = 0
-        Dim count As Integer = 0
         Dim formatFilter As String = String.Empty
 
         For Each codec As ImageCodecInfo In ImageCodecInfo.GetImageEncoders

@@ -42,12 +42,6 @@ Public Class NextDateControl
     Dim MyDate As Globalization.CultureInfo
     Dim txtMask As String = ""
 
-    Dim MakeCaps As Boolean = False
-    Dim IsSpaceKey As Boolean = False
-    Dim IsShiftKey As Keys
-    Dim IsShiftKeyPressed As Boolean = False
-    Dim IsCapsLockPressed As Boolean = False
-
     Dim FirstTimeEnter As Boolean = False
     Private LabelNameX As New Label
     Dim OldLabelFontColor As Color
@@ -59,7 +53,7 @@ Public Class NextDateControl
             LabelNameX = value
         End Set
     End Property
-    Private Sub DBTextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt.GotFocus
+    Private Sub NextDateControl_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt.GotFocus
         ' The label is recoloured only when it has text, so the default empty label is never
         ' touched.
         If Not String.IsNullOrEmpty(LabelNameX.Text) Then
@@ -68,7 +62,7 @@ Public Class NextDateControl
         End If
     End Sub
 
-    Private Sub DBTextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt.LostFocus
+    Private Sub NextDateControl_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt.LostFocus
         If Not String.IsNullOrEmpty(LabelNameX.Text) Then
             LabelNameX.ForeColor = OldLabelFontColor
         End If

@@ -258,7 +258,7 @@ Public Class NextUtil
     ''' Otherwise it strips enclosing parentheses, a leading sign or a known function call, and
     ''' finally reads the text as a number.
     ''' </summary>
-    <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining Or System.Runtime.CompilerServices.MethodImplOptions.NoOptimization)> Public Function EvaluateExpression(ByVal expression As String) As Double
+    Public Function EvaluateExpression(ByVal expression As String) As Double
         ' remove spaces
         Dim expr As String = Replace$(expression, " ", "")
 
@@ -478,7 +478,7 @@ Public Class NextUtil
         End If
     End Function
 
-    <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining Or System.Runtime.CompilerServices.MethodImplOptions.NoOptimization)> Public Function Factorial(ByVal value As Double) As Double
+    Public Function Factorial(ByVal value As Double) As Double
         Dim res As Double
 
         ' CLng rounds, so a fractional value such as 3.5 differs from it and raises.

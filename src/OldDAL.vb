@@ -11,17 +11,10 @@ Imports System.Windows.Forms
 Class OldDAL
 
 
-    Private mDataSource As String
-    Private mDatabaseName As String
-    Private mUserName As String
-    Private mPassword As String
-    Private mConnectionTimeout As Integer
-    Private mMultipleActiveResultSets As Boolean
-    Private mAsynchronousProcessing As Boolean
     Private mConnectionString As String
     Public Check As String
     Public Con As SqlConnection
-    Public ReadOnly Property ConnectionSring() As String
+    Public ReadOnly Property ConnectionString() As String
         Get
             Return Me.mConnectionString
         End Get
@@ -186,7 +179,6 @@ Class OldDAL
             Dim Pos1 As Integer = InStr(1, ErrStr, "'")
             Dim Pos2 As Integer = InStr(Pos1 + 1, ErrStr, "'")
             RS = Mid(ErrStr, Pos1, Pos2 - Pos1 + 1)
-            Pos1 = Pos2
 
             Select Case Ex.Number
 
@@ -201,8 +193,6 @@ Class OldDAL
                     MessageBoxIcon.None, MessageBoxDefaultButton.Button1)
 
                 Case 547
-                    Pos1 = Pos2
-                    Pos1 = Pos2
                     ' Text that starts with "The DELETE" is treated as a delete conflict and shows
                     ' the part after the underscore. Otherwise it shows the part before the
                     ' underscore.
@@ -238,21 +228,21 @@ Class OldDAL
 
     ''' <summary>
     ''' Drops the first 7 characters and the last one of Relation. Example: "'abcdefX_Y'" (11 chars)
-    ''' gives ti = "X_Y" and tj = 2, so F returns 'X' and P returns 'Y'. With no underscore, F
-    ''' throws because the length is negative, and the caller catches it.
+    ''' gives Inner = "X_Y" and UnderscorePos = 2, so F returns 'X' and P returns 'Y'. With no
+    ''' underscore, F throws because the length is negative, and the caller catches it.
     ''' </summary>
     Private Function FieldName(ByVal Relation As String, ByVal FP As String) As String
-        Dim ti As String
-        Dim tj As Integer
-        ti = Mid(Relation, 8, Len(Relation) - 8)
-        tj = InStr(1, ti, "_")
+        Dim Inner As String
+        Dim UnderscorePos As Integer
+        Inner = Mid(Relation, 8, Len(Relation) - 8)
+        UnderscorePos = InStr(1, Inner, "_")
         Select Case FP
             Case "F"
-                Return "'" & Mid(ti, 1, tj - 1) & "'"
+                Return "'" & Mid(Inner, 1, UnderscorePos - 1) & "'"
             Case "P"
-                Return "'" & Mid(ti, tj + 1, Len(ti) - tj) & "'"
+                Return "'" & Mid(Inner, UnderscorePos + 1, Len(Inner) - UnderscorePos) & "'"
             Case "U"
-                Return "'" & ti & "'"
+                Return "'" & Inner & "'"
             Case Else
                 Return "Proper Relation Name is not Defined . . ."
         End Select

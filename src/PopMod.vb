@@ -37,32 +37,32 @@ Module PopMod
 
 
         Dim Com As New OleDb.OleDbCommand(sqlQuery, myCon, vTrans)
-        Dim vTableaux As OleDb.OleDbDataReader = Nothing
+        Dim Reader As OleDb.OleDbDataReader = Nothing
         Try
             If myCon.State <> ConnectionState.Open Then
                 myCon.Open()
             End If
-            vTableaux = Com.ExecuteReader
+            Reader = Com.ExecuteReader
         Catch ex As Exception
             MsgBox("Error : " & ex.Message.ToString, MsgBoxStyle.OkOnly, "Table Open Error")
         End Try
-        Return vTableaux
+        Return Reader
     End Function
 
 
     Function PickRecord(ByVal myCon As SqlClient.SqlConnection, ByVal sqlQuery As String, Optional ByVal vTrans As SqlClient.SqlTransaction = Nothing) As SqlDataReader
 
         Dim Com As New SqlCommand(sqlQuery, myCon, vTrans)
-        Dim vTableaux As SqlDataReader = Nothing
+        Dim Reader As SqlDataReader = Nothing
         Try
             If myCon.State <> ConnectionState.Open Then
                 myCon.Open()
             End If
-            vTableaux = Com.ExecuteReader
+            Reader = Com.ExecuteReader
         Catch ex As Exception
             MsgBox("Error : " & ex.Message.ToString, MsgBoxStyle.OkOnly, "Table Open Error")
         End Try
-        Return vTableaux
+        Return Reader
     End Function
 
     Sub FormatForMultiselection(ByVal f As HelpComponents.frmPop)
