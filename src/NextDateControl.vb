@@ -53,7 +53,7 @@ Public Class NextDateControl
             LabelNameX = value
         End Set
     End Property
-    Private Sub NextDateControl_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt.GotFocus
+    Private Sub txt_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt.GotFocus
         ' The label is recoloured only when it has text, so the default empty label is never
         ' touched.
         If Not String.IsNullOrEmpty(LabelNameX.Text) Then
@@ -62,7 +62,7 @@ Public Class NextDateControl
         End If
     End Sub
 
-    Private Sub NextDateControl_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt.LostFocus
+    Private Sub txt_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt.LostFocus
         If Not String.IsNullOrEmpty(LabelNameX.Text) Then
             LabelNameX.ForeColor = OldLabelFontColor
         End If
